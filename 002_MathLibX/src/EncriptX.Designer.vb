@@ -1,0 +1,17 @@
+Partial Public Class EncriptX
+    Inherits System.Windows.Forms.UserControl
+
+    'La méthode substituée Dispose du UserControl pour nettoyer la liste des composants.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+End Class
