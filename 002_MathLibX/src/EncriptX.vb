@@ -56,7 +56,7 @@ Partial Public Class EncriptX
                 ascint = ascint - rnd2
                 If ascint < 0 Then ascint = ascint + asccap
                 If ascint > asccap Then ascint = ascint - asccap
-                strchar = (Chr$(ascint))
+                strchar = (Chr(ascint))
                 encDstring = encDstring & strchar
             Next index
             If StrComp(Password, encDstring, 1) <> 0 Then
@@ -81,7 +81,7 @@ Partial Public Class EncriptX
             End If
             If ascint < 0 Then ascint = ascint + asccap
             If ascint > asccap Then ascint = ascint - asccap
-            strchar = (Chr$(ascint))
+            strchar = (Chr(ascint))
             encryptedstring = encryptedstring & strchar
         Next index
         stringdata = encryptedstring

@@ -14,4 +14,10 @@ Partial Public Class FFTX
     'Requise par le Concepteur Windows Form
     Private components As System.ComponentModel.IContainer
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "FFTX"
+    End Sub
+
 End Class

@@ -12,4 +12,10 @@ Partial Class KalmanFtX
         MyBase.Dispose(disposing)
     End Sub
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "KalmanFtX"
+    End Sub
+
 End Class

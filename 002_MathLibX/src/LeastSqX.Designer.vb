@@ -12,4 +12,10 @@ Partial Class LeastSqX
         MyBase.Dispose(disposing)
     End Sub
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "LeastSqX"
+    End Sub
+
 End Class

@@ -14,4 +14,10 @@ Partial Class RootX
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container()
+        Me.Name = "RootX"
+    End Sub
+
 End Class

@@ -1,0 +1,14 @@
+#!/bin/bash
+# Builds every part (native stand-ins, 001-004, stand-ins, tests) and runs all tests.
+set -e
+cd "$(dirname "$0")"
+for m in stubs/*/Makefile; do [ -f "$m" ] && make -s -C "$(dirname "$m")"; done
+dotnet build SuperGraphics.slnx -c Release -nologo -v q
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+fail=0
+for d in tests/*/bin/Release/net48/*.Tests.dll; do
+  (cd "$(dirname "$d")" && MONO_IOMAP=all xvfb-run -a mono "$runner" "$(basename "$d")" -noshadow) | tee -a /tmp/sg-tests.$$ || fail=1
+done
+grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*' /tmp/sg-tests.$$ | awk -F'[:,] *' '{t+=$2; f+=$4+$6} END {print t-f " passed, " f+0 " failed"}'
+rm -f /tmp/sg-tests.$$
+exit $fail
