@@ -807,7 +807,7 @@ Partial Public Class NewPrintFunctions
                 Dim LineC As String
                 Dim BOMCC As String
                 Dim BOMP As New ArrayList
-                For Each Data In BOMData
+                For Each Data As String In BOMData
                     BOMC = 0
                     ' Lines are read as <key>-Line1, -Line2 and onward until the default value
                     ' comes back.

@@ -5,7 +5,6 @@ Imports MathLibX
 Imports System.IO
 
 Partial Module Module1
-    Private Property FFTX1 As FFTX
 
     Private Function Set_7100_Wave_Data(ByVal edspoint) As Boolean
         Dim Offset As Integer
@@ -393,7 +392,7 @@ Partial Module Module1
         Next
 
         FFTX1 = New FFTX
-        loop1 = FFTX1.FFT(data(0), nw)
+        loop1 = FFTX1.FFT(data, nw)
         Dim f As Single
         Dim df As Single
         ' Integer division drops the odd hertz, so ESR 1024 with nw 1024 gives df = 1 and ESR 1025

@@ -308,6 +308,12 @@ Partial Module Module1
 #End Region
 
 
+    Public Enum RoundType
+        Nearest
+        Up
+        Down
+    End Enum
+
     Public Function RoundAmount(value As Decimal, stepAmount As Decimal, Optional type As RoundType = RoundType.Nearest) As Decimal
         ' For example, value 7.3 with step 0.5 gives 14.6 steps. Nearest and Up give 15 and return
         ' 7.5, while Down gives 14 and returns 7.0. A step of zero throws on this division.

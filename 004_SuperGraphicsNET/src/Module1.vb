@@ -103,15 +103,6 @@ Module Module1
     Public ColorFlag As Boolean
     Public Zooming As Boolean
 
-    Public Structure GPSRecord
-        Dim Lat As Double
-        Dim Lon As Double
-        Dim Time As Date
-        Dim Quality As Integer
-        Dim Sats As Integer
-        Dim ExtLine As String
-    End Structure
-
     Public EGPS As GPSRecord
 
     Public RIB() As Byte
@@ -126,11 +117,6 @@ Module Module1
     Public CommSpeed As String
 
 #Region "Declarations for GCTSub Dialog Box"
-
-    Public Structure GraphInfo
-        Dim VertScaleType As Char
-        Dim DateDisplayType As String
-    End Structure
 
     ''' <summary>
     ''' Upper bound 2 gives three entries, indices 0 to 2.
@@ -274,8 +260,6 @@ Module Module1
     Private Const ID_BUT_IGNORE = 5
     Private Const ID_BUT_YES = 6
     Private Const ID_BUT_NO = 7
-
-    Private Delegate Function HookProc(ByVal nCode As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
 
     Private dlgHookProc As HookProc
 
