@@ -36,7 +36,7 @@ namespace MathLibX
 
         public void Dispose()
         {
-            this.Finalize();
+            if (this.m_ConnectionPoint != null) Marshal.ReleaseComObject(this.m_ConnectionPoint);
             // This comes after the cleanup so that the finalizer does not run it again.
             GC.SuppressFinalize(this);
         }
