@@ -5,6 +5,11 @@ Imports System.Windows.Forms.DataVisualization.Charting
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form
 
+    Dim FPTab As Boolean
+    Dim PrevDrive As Integer
+    Dim LB1Hold As Integer
+    Dim s As Series
+
     Private Function ApplyOK(ByVal AOK, ByVal FromREG)
         Save_ConfigControls()
         Set_Globals_FromReg()

@@ -43,7 +43,7 @@ Partial Public Class Form3
                         ' The preview always goes to the single key USERKEY-Line1 and replaces the
                         ' one stored before, then the chart is replotted from that key.
                         SaveSetting("SuperGraphics2020", "BOMSTANDARDS", "USERKEY-Line1", NewLine)
-                        Plot_Standards_Setup(Nothing, "USERKEY")
+                        Plot_Standards_Setup(New Object() {Nothing, "USERKEY"})
                     End If
                 End If
             End If
