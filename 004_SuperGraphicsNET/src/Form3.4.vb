@@ -275,7 +275,7 @@ Partial Public Class Form3
             DataGridView1.Focus()
             DataGridView1.CurrentCell = DataGridView1.Rows(0).Cells(0)
         Catch ex As Exception
-            MsgBox("Numbers only, please" & vbCrLf & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.OkOnly, langRM.GetString("1263"))
+            MsgBox("Numbers only, please" & vbCrLf & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.OkOnly, langRM.GetString("EN1263"))
         End Try
 
     End Function
