@@ -24,7 +24,7 @@ namespace ConsoleApplication1
             Console.WriteLine("Stopping SuperGraphics.....");
             // Every process with this name is killed so the executable is not locked when it is
             // copied over.
-            foreach (var x in System.Diagnostics.Process.GetProcesses())
+            foreach (var x in System.Diagnostics.Process.GetProcessesByName("SuperGraphics.NET"))
             {
                 if (x.ProcessName == "SuperGraphics.NET")
                     x.Kill();
@@ -69,7 +69,7 @@ namespace ConsoleApplication1
                     string folder = AppDomain.CurrentDomain.BaseDirectory;
                     // The restart uses the updater's own folder, not the folder of the path given,
                     // so both must be the same for the new build to start.
-                    var proc1 = new System.Diagnostics.ProcessStartInfo(folder + "SuperGraphics.NET.EXE");
+                    var proc1 = new System.Diagnostics.ProcessStartInfo(folder + "SuperGraphics.NET.exe");
                     System.Diagnostics.Process.Start(proc1);
                 }
                 catch (Exception ex)
@@ -93,7 +93,7 @@ namespace ConsoleApplication1
                     MsgBox("Downgrade complete.", MsgBoxStyle.OkOnly, "Restart SuperGraphics II");
 
                     string folder2 = AppDomain.CurrentDomain.BaseDirectory;
-                    var proc2 = new System.Diagnostics.ProcessStartInfo(folder2 + "SuperGraphics.NET.EXE");
+                    var proc2 = new System.Diagnostics.ProcessStartInfo(folder2 + "SuperGraphics.NET.exe");
                     System.Diagnostics.Process.Start(proc2);
                 }
             }
