@@ -34,10 +34,10 @@ Partial Public Class PrintFunctions2023
             Case "D"
                 PortWave(g, ScaleX, ScaleY)
                 PortBOM(g, ScaleX, ScaleY)
-                PortDispAccel(g, ScaleX, ScaleY, False)
+                PortDispAccel(g, ScaleX, ScaleY, True)
             Case "A"
                 PortWave(g, ScaleX, ScaleY)
-                PortDispAccel(g, ScaleX, ScaleY, True)
+                PortDispAccel(g, ScaleX, ScaleY, False)
                 LandStats(g, ScaleX, ScaleY)
 
             Case "W"
