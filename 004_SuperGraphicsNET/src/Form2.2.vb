@@ -14,7 +14,7 @@ Partial Public Class Form2
 
 #End Region
 
-    Private Sub PBGraphs_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PBGraphs_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBGraphs.MouseMove
         If Name = "BOM" Or Name = "FFT" Then
             ' The tooltip is recomputed only when both X and Y differ from the last handled
             ' position. A move along a single axis keeps the old text.
@@ -306,8 +306,9 @@ Partial Public Class Form2
             If FilteredWave = True Then Filt_Stats(3)
         End If
         ' Grafs must be non-empty for Substring(0, 1). This channel uses ASH as its gain and draws
-        ' no filtered trace.
-        If CheckBox4.Checked = True And CheckBox4.Visible = True And Grafs.Substring(0, 1) = "S" Then
+        ' no filtered trace. Chan2Show is 4 when Load shows the air row (CheckBox4.Visible itself
+        ' reads False until the form is shown, which the first drawing precedes).
+        If CheckBox4.Checked = True And Chan2Show = 4 And Grafs.Substring(0, 1) = "S" Then
             N = 0
             i += 1
             For Samp = D To E

@@ -136,7 +136,7 @@ Partial Public Class Form2
 
     'Setup picturebox boxes so that they can have active left and
     'right arrows drawn on their faces.
-    Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
         ' The left arrow steps back and the right arrow steps forward. ZAP stays within 0 to
         ' ZCounter.
         ZAP -= 1
@@ -151,19 +151,19 @@ Partial Public Class Form2
         End If
     End Sub
 
-    Private Sub PictureBox1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseEnter
         If ZAP > 0 Then PictureBox1.BackColor = Color.AliceBlue
         ' The flag toggles rather than being set, so it relies on enter and leave arriving in
         ' pairs. While it is true, the arrow is drawn longer.
         If P1Swap = False Then P1Swap = True Else P1Swap = False
     End Sub
 
-    Private Sub PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave
         PictureBox1.BackColor = ZoomBox.BackColor
         If P1Swap = False Then P1Swap = True Else P1Swap = False
     End Sub
 
-    Private Sub PictureBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox2.Click
         ZAP += 1
         If ZAP > ZCounter Then ZAP = ZCounter
         If ZAP <= ZCounter And ZCounter > 0 Then
@@ -175,17 +175,17 @@ Partial Public Class Form2
         End If
     End Sub
 
-    Private Sub PictureBox2_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox2_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox2.MouseEnter
         If ZAP < ZCounter Then PictureBox2.BackColor = Color.AliceBlue
         If P2Swap = False Then P2Swap = True Else P2Swap = False
     End Sub
 
-    Private Sub PictureBox2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox2_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox2.MouseLeave
         PictureBox2.BackColor = ZoomBox.BackColor
         If P2Swap = False Then P2Swap = True Else P2Swap = False
     End Sub
 
-    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PictureBox1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
         Dim np As Pen
         If ZAP > 0 Then
             np = New Pen(Color.Blue, 10)
@@ -194,7 +194,7 @@ Partial Public Class Form2
         End If
     End Sub
 
-    Private Sub PictureBox2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PictureBox2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox2.Paint
         Dim np As Pen
         If ZAP < ZCounter Then
             np = New Pen(Color.Blue, 10)
@@ -274,20 +274,20 @@ Partial Public Class Form2
         End If 'Set order for auto characteristic
     End Function
 
-    Private Sub rdoFiltering_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub rdoFiltering_Click(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rdoFrench.MouseClick, rdoAWayt.MouseClick, rdoBand.MouseClick, rdoLow.MouseClick, rdoHigh.MouseClick
         ' The fourth character of the clicked radio button's name picks the layout: rdoFrench
         ' gives F, rdoAWayt A, rdoBand B, rdoLow L, rdoHigh H. Renaming these controls changes the
         ' filter that gets selected.
         Call Select_Filter_Controls(sender.name.substring(3, 1))
     End Sub
 
-    Private Sub chkAdvanced_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub chkAdvanced_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkAdvanced.MouseUp
         ' X matches no case, so this only refreshes the order controls.
         Select_Filter_Controls("X")
         chkBandStop.Checked = False
     End Sub
 
-    Private Sub btnAddHeader_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnAddHeader_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddHeader.Click
         Dim Ans As Integer
         Dim FS As FileStream
         Dim STW As StreamWriter
@@ -308,10 +308,10 @@ Partial Public Class Form2
             inpString &= "[[" & IIf(IsDBNull(txtLocation.Text), "NoLocation", txtLocation.Text)            '(1)Location
             inpString &= "[[" & IIf(IsDBNull(txtOperator.Text), "", txtOperator.Text)    '(2)Operator
             inpString &= "[[" & IIf(IsDBNull(txtNotes.Text), "", txtNotes.Text)          '(3)Notes
-            ' CInt rounds a decimal entry to even, so 12.5 becomes 12 and 13.5 becomes 14. It
-            ' throws on text that isn't a number.
-            inpString &= "[[" & If(IsDBNull(txtDistBL.Text) Or txtDistBL.Text = "", "0", CStr(CInt(txtDistBL.Text))) '(4)Distance to Baseline
-            inpString &= "[[" & If(IsDBNull(txtMCharge) Or txtMCharge.Text = "", "0", CStr(CInt(txtMCharge.Text)))                '(5)Main Charge
+            ' Val reads the leading number, so the unit suffix the boxes carry ("120ft") is
+            ' dropped. CInt then rounds a decimal entry to even, so 12.5 becomes 12.
+            inpString &= "[[" & If(IsDBNull(txtDistBL.Text) Or txtDistBL.Text = "", "0", CStr(CInt(Val(txtDistBL.Text)))) '(4)Distance to Baseline
+            inpString &= "[[" & If(IsDBNull(txtMCharge) Or txtMCharge.Text = "", "0", CStr(CInt(Val(txtMCharge.Text))))                '(5)Main Charge
             STW.Write(inpString + vbNewLine)
             STW.Close()
 
@@ -325,7 +325,7 @@ Partial Public Class Form2
         SaveSetting("SuperGraphics2020", "Startup", "Filtering", FiltValues)
     End Function
 
-    Private Sub btnFiltOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFiltOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFiltOK.Click
         Dim LoFil, HiFil As Integer
         Dim FValues As String
         Dim C1 As Integer
@@ -368,18 +368,17 @@ Partial Public Class Form2
                 C1 = 0
                 For i As Integer = 1 To 3
                     Select Case i
-                        ' C1 counts only the ticked boxes, so FilterWave gets the position among
-                        ' ticked channels, not the box number. With only boxes 2 and 3 ticked,
-                        ' they get 1 and 2.
-                        Case 1 : If CheckBox1.Checked = True Then C1 = C1 + 1 : FilterWave(AValues, C1)
-                        Case 2 : If CheckBox2.Checked = True Then C1 = C1 + 1 : FilterWave(AValues, C1)
-                        Case 3 : If CheckBox3.Checked = True Then C1 = C1 + 1 : FilterWave(AValues, C1)
+                        ' FilterWave takes the channel number (1 R, 2 T, 3 V), so each ticked box
+                        ' filters its own channel.
+                        Case 1 : If CheckBox1.Checked = True Then FilterWave(AValues, i)
+                        Case 2 : If CheckBox2.Checked = True Then FilterWave(AValues, i)
+                        Case 3 : If CheckBox3.Checked = True Then FilterWave(AValues, i)
                     End Select
                 Next i
         End Select
     End Sub
 
-    Private Sub btnFiltCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFiltCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFiltCancel.Click
         grpFiltering.Visible = False : Me.Name = "ANZ"
 
         ZCounter = 0 : ZAP = 0 : Call Draw_Event_Picker(Me.Name)

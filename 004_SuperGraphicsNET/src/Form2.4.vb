@@ -10,7 +10,7 @@ Partial Public Class Form2
 #Region "VARIABLE"
 #End Region
 
-    Private Sub chkUseHeaders_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub chkUseHeaders_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkUseHeaders.MouseUp
         If chkUseHeaders.Checked = True Then
             btnAddHeader.Visible = False
             Configure_SG2 = New Form3(False)
@@ -62,6 +62,58 @@ Partial Public Class Form2
             txtNotes.Text = ENotes
         End If
     End Sub
+    ''' <summary>
+    ''' The caller names the window by its mode before showing it: "BOM", "FFT", "FILT" or "ANZ";
+    ''' any other name opens the wave view ("ANZ"). The event must already be loaded into the
+    ''' module's globals.
+    ''' </summary>
+    Private Sub Form2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Name <> "BOM" And Name <> "FFT" And Name <> "FILT" Then Name = "ANZ"
+        Call Set_Controls_Language()
+
+        ' chkUseHeaders starts unchecked, so this fills the header boxes from the loaded event.
+        Call chkUseHeaders_MouseUp(chkUseHeaders, Nothing)
+
+        ' The air channel shows only when the graphs setting starts with "S". The BOM view plots
+        ' the three seismic channels, so there it is left out and the rows match its three plots.
+        ' Visible reads False until the form is shown, so the drawing reads Chan2Show instead.
+        If Grafs.Substring(0, 1) = "S" And Name <> "BOM" Then Chan2Show = 4 Else Chan2Show = 3
+        CheckBox4.Visible = Chan2Show = 4
+
+        ' The last filter saved by btnFiltOK (type/order/FRQ1/FRQ2) sets up the filter panel.
+        Dim SavedFilt() As String = Split(GetSetting("SuperGraphics2020", "Startup", "Filtering", "L/-1/100/"), "/")
+        If UBound(SavedFilt) = 3 Then
+            chkAdvanced.Checked = Val(SavedFilt(1)) > 0
+            cboOrder.Text = SavedFilt(1)
+            txtFRQ1.Text = SavedFilt(2)
+            txtFRQ2.Text = SavedFilt(3)
+            Select_Filter_Controls(SavedFilt(0))
+            chkBandStop.Checked = SavedFilt(0) = "S"
+            ' Select only focuses a radio button, which checks it once the form is shown, so the
+            ' saved type is checked here.
+            rdoFrench.Checked = SavedFilt(0) = "F"
+            rdoAWayt.Checked = SavedFilt(0) = "A"
+            rdoBand.Checked = SavedFilt(0) = "B" Or SavedFilt(0) = "S"
+            rdoLow.Checked = SavedFilt(0) = "L"
+            rdoHigh.Checked = SavedFilt(0) = "H"
+        End If
+
+        'Zoom level 0 is the whole event: the full graph width in pixels, all samples (bars) in data
+        GSW = PBAnalyze.Width * 0.9
+        ZOOMArray(0, 0) = 0
+        ZOOMArray(0, 1) = GSW
+        ZOOMArrayData(0, 0) = 0
+        If NSMode = "0B" Then ZOOMArrayData(0, 1) = EBarIC - 1 Else ZOOMArrayData(0, 1) = NumSAMP + NumPBSamp
+        StartX = 0
+        LastX = GSW
+        ZCounter = 0 : ZAP = 0
+        Zooming = False
+        GlobalZoomX1 = 0
+        GlobalZoomX2 = EDD * ESR
+        FilteredWave = False
+
+        Call Draw_Event_Picker(Name)
+    End Sub
     Private Sub Form2_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' The event list in Form1 is reloaded only when RefreshEvents was set while this window
         ' was open.
@@ -76,7 +128,7 @@ Partial Public Class Form2
     Public Structure ComplexeDouble
         Dim R, I As Double
     End Structure
-    Private Sub btnAddHeader_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnAddHeader_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddHeader.MouseHover
     End Sub
     ''' <summary>
     ''' Only the direct children of the form are disabled; nested controls are greyed out through
@@ -99,17 +151,17 @@ Partial Public Class Form2
         Next
 
     End Function
-    Private Sub PictureBox3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox3.MouseHover
     End Sub
-    Private Sub PictureBox4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox4.MouseHover
     End Sub
-    Private Sub txtDistBL_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-        txtDistBL.Text &= DisplayD
+    Private Sub txtDistBL_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDistBL.LostFocus
+        If Not txtDistBL.Text.EndsWith(DisplayD) Then txtDistBL.Text &= DisplayD
     End Sub
-    Private Sub txtMCharge_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-        txtMCharge.Text &= DisplayW
+    Private Sub txtMCharge_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMCharge.LostFocus
+        If Not txtMCharge.Text.EndsWith(DisplayW) Then txtMCharge.Text &= DisplayW
     End Sub
-    Private Sub chkBandStop_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub chkBandStop_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles chkBandStop.MouseUp
         ' Band-stop hides the order choice and clears the advanced option.
         If chkBandStop.Checked = True Then
             chkAdvanced.Checked = False
@@ -148,7 +200,23 @@ Partial Public Class Form2
         ToolTipA.SetToolTip(txtNotes, langRM.GetString("EN1139"))
     End Function
 
-    Private Sub btnSaveHeaderEvent_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Writes the header boxes into a copy of the event beside it (name_NSC plus the event's
+    ''' extension) and has the main window's event list reloaded when this window closes.
+    ''' </summary>
+    Private Sub btnSaveHeaderEvent_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveHeaderEvent.Click
+        Dim SavedName As String
+        SavedName = Write_NSC_NSZ(False, txtCompany.Text, txtLocation.Text, txtOperator.Text, txtNotes.Text, txtDistBL.Text, txtMCharge.Text, FileToUse)
+        ' Write_NSC_NSZ returns the text "False" when either file could not be read or written.
+        If SavedName = "False" Then
+            MsgBox("The header could not be saved into " & FileToUse, MsgBoxStyle.Exclamation, "Save Header")
+        Else
+            RefreshEvents = True
+            MsgBox("Done." & vbCrLf & SavedName, MsgBoxStyle.OkOnly, "Header Saved")
+        End If
+    End Sub
+
+    Private Sub btnSaveHeaderEvent_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveHeaderEvent.MouseHover
     End Sub
 
 End Class
