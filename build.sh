@@ -3,7 +3,7 @@
 set -e
 cd "$(dirname "$0")"
 for m in stubs/*/Makefile; do [ -f "$m" ] && make -s -C "$(dirname "$m")"; done
-dotnet build SuperGraphics.slnx -c Release -nologo -v q
+dotnet build SuperGraphics.slnx -c Release -nologo -v q -clp:ErrorsOnly
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 fail=0
 for d in tests/*/bin/Release/net48/*.Tests.dll; do
