@@ -27,9 +27,34 @@ Partial Class Form1
         Me.mnuRefresh = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuEvent = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuAnalyse = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuBOM = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFFT = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFilter = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuHeader = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuBarLive = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuExport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExportSummaryCSV = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExportCSV = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuSummaryReport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExportDisp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExportAccel = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDF = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFPortrait = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFQ = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFW = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFF = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFD = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFA = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFB = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuPDFL = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuTools = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuDownloadTCP = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuDownloadSerial = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuConfig = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuAbout = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuSendSupport = New System.Windows.Forms.ToolStripMenuItem()
         Me.TabControl1 = New System.Windows.Forms.TabControl()
         Me.TabPage1 = New System.Windows.Forms.TabPage()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
@@ -68,12 +93,100 @@ Partial Class Form1
         Me.mnuRefresh.Text = "&Refresh list"
         Me.mnuExit.Name = "mnuExit"
         Me.mnuExit.Text = "E&xit"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuAnalyse)
+        Me.mnuAnalyse.Name = "mnuAnalyse"
+        Me.mnuAnalyse.Text = "&Analyse..."
+        Me.mnuAnalyse.Tag = "ANZ"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuBOM)
+        Me.mnuBOM.Name = "mnuBOM"
+        Me.mnuBOM.Text = "&BOM..."
+        Me.mnuBOM.Tag = "BOM"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuFFT)
+        Me.mnuFFT.Name = "mnuFFT"
+        Me.mnuFFT.Text = "&FFT..."
+        Me.mnuFFT.Tag = "FFT"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuFilter)
+        Me.mnuFilter.Name = "mnuFilter"
+        Me.mnuFilter.Text = "F&ilter..."
+        Me.mnuFilter.Tag = "FILT"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuHeader)
+        Me.mnuHeader.Name = "mnuHeader"
+        Me.mnuHeader.Text = "&Header..."
+        Me.mnuHeader.Tag = "HDR"
+        Me.mnuEvent.DropDownItems.Add(Me.mnuBarLive)
+        Me.mnuBarLive.Name = "mnuBarLive"
+        Me.mnuBarLive.Text = "Bar-&live viewer..."
         Me.mnuEvent.Name = "mnuEvent"
         Me.mnuEvent.Text = "&Event"
+        Me.mnuExport.DropDownItems.Add(Me.mnuExportSummaryCSV)
+        Me.mnuExportSummaryCSV.Name = "mnuExportSummaryCSV"
+        Me.mnuExportSummaryCSV.Text = "CSV &summary (SPGSummary.CSV)"
+        Me.mnuExport.DropDownItems.Add(Me.mnuExportCSV)
+        Me.mnuExportCSV.Name = "mnuExportCSV"
+        Me.mnuExportCSV.Text = "&CSV of each event"
+        Me.mnuExport.DropDownItems.Add(Me.mnuSummaryReport)
+        Me.mnuSummaryReport.Name = "mnuSummaryReport"
+        Me.mnuSummaryReport.Text = "Summary &report"
+        Me.mnuExport.DropDownItems.Add(Me.mnuExportDisp)
+        Me.mnuExportDisp.Name = "mnuExportDisp"
+        Me.mnuExportDisp.Text = "&Displacement CSV"
+        Me.mnuExport.DropDownItems.Add(Me.mnuExportAccel)
+        Me.mnuExportAccel.Name = "mnuExportAccel"
+        Me.mnuExportAccel.Text = "&Acceleration CSV"
+        Me.mnuExport.DropDownItems.Add(Me.mnuPDF)
+        Me.mnuPDF.Name = "mnuPDF"
+        Me.mnuPDF.Text = "&PDF report"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFPortrait)
+        Me.mnuPDFPortrait.Name = "mnuPDFPortrait"
+        Me.mnuPDFPortrait.Text = "&Portrait pages"
+        Me.mnuPDFPortrait.CheckOnClick = True
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFQ)
+        Me.mnuPDFQ.Name = "mnuPDFQ"
+        Me.mnuPDFQ.Text = "&Waveform and BOM..."
+        Me.mnuPDFQ.Tag = "Q"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFW)
+        Me.mnuPDFW.Name = "mnuPDFW"
+        Me.mnuPDFW.Text = "Wa&veform only..."
+        Me.mnuPDFW.Tag = "W"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFF)
+        Me.mnuPDFF.Name = "mnuPDFF"
+        Me.mnuPDFF.Text = "&FFT..."
+        Me.mnuPDFF.Tag = "F"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFD)
+        Me.mnuPDFD.Name = "mnuPDFD"
+        Me.mnuPDFD.Text = "&Displacement..."
+        Me.mnuPDFD.Tag = "D"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFA)
+        Me.mnuPDFA.Name = "mnuPDFA"
+        Me.mnuPDFA.Text = "&Acceleration..."
+        Me.mnuPDFA.Tag = "A"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFB)
+        Me.mnuPDFB.Name = "mnuPDFB"
+        Me.mnuPDFB.Text = "&Bar graph..."
+        Me.mnuPDFB.Tag = "B"
+        Me.mnuPDF.DropDownItems.Add(Me.mnuPDFL)
+        Me.mnuPDFL.Name = "mnuPDFL"
+        Me.mnuPDFL.Text = "&Summary table..."
+        Me.mnuPDFL.Tag = "L"
         Me.mnuExport.Name = "mnuExport"
         Me.mnuExport.Text = "E&xport"
+        Me.mnuTools.DropDownItems.Add(Me.mnuSendSupport)
+        Me.mnuSendSupport.Name = "mnuSendSupport"
+        Me.mnuSendSupport.Text = "&Send to support..."
+        Me.mnuTools.DropDownItems.Add(Me.mnuConfig)
+        Me.mnuConfig.Name = "mnuConfig"
+        Me.mnuConfig.Text = "&Configuration..."
+        Me.mnuTools.DropDownItems.Add(Me.mnuDownloadTCP)
+        Me.mnuDownloadTCP.Name = "mnuDownloadTCP"
+        Me.mnuDownloadTCP.Text = "Download (TCP)"
+        Me.mnuTools.DropDownItems.Add(Me.mnuDownloadSerial)
+        Me.mnuDownloadSerial.Name = "mnuDownloadSerial"
+        Me.mnuDownloadSerial.Text = "Download (serial)"
         Me.mnuTools.Name = "mnuTools"
         Me.mnuTools.Text = "&Tools"
+        Me.mnuHelp.DropDownItems.Add(Me.mnuAbout)
+        Me.mnuAbout.Name = "mnuAbout"
+        Me.mnuAbout.Text = "&About..."
         Me.mnuHelp.Name = "mnuHelp"
         Me.mnuHelp.Text = "&Help"
         '
@@ -208,9 +321,34 @@ Partial Class Form1
     Friend WithEvents mnuRefresh As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuEvent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAnalyse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBOM As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFFT As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFilter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHeader As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBarLive As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportSummaryCSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportCSV As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSummaryReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportDisp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportAccel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFPortrait As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFQ As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFW As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPDFL As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDownloadTCP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDownloadSerial As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConfig As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSendSupport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage

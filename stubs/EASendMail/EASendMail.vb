@@ -122,6 +122,8 @@ Namespace EASendMail
                 Try
                     smtp.Send(msg)
                 Catch ex As System.Net.Mail.SmtpException
+                    ' A network failure (refused, unreachable) reaches the caller as the SocketException it is.
+                    If TypeOf ex.InnerException Is System.Net.Sockets.SocketException Then Throw ex.InnerException
                     Throw New SmtpServerException(ex.Message)
                 End Try
             End Using
