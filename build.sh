@@ -6,8 +6,9 @@ for m in stubs/*/Makefile; do [ -f "$m" ] && make -s -C "$(dirname "$m")"; done
 dotnet build SuperGraphics.slnx -c Release -nologo -v q -clp:ErrorsOnly
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 fail=0
+top=$PWD
 for d in tests/*/bin/Release/net48/*.Tests.dll; do
-  (cd "$(dirname "$d")" && MONO_IOMAP=all xvfb-run -a mono "$runner" "$(basename "$d")" -noshadow -parallel none) | tee -a /tmp/sg-tests.$$ || fail=1
+  (cd "$(dirname "$d")" && MONO_IOMAP=all LD_PRELOAD="$top/stubs/pty/libptyshim.so" xvfb-run -a mono "$runner" "$(basename "$d")" -noshadow -parallel none) | tee -a /tmp/sg-tests.$$ || fail=1
 done
 grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*' /tmp/sg-tests.$$ | awk -F'[:,] *' '{t+=$2; f+=$4+$6} END {print t-f " passed, " f+0 " failed"}'
 rm -f /tmp/sg-tests.$$

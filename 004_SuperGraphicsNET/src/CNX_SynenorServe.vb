@@ -227,7 +227,7 @@ Module CNX_SynenorServe
                             UPG = MsgBox("Ready to upgrade ... " & langRM.GetString("EN1206") & "?", MsgBoxStyle.OkCancel, langRM.GetString("EN1347") & "(RCV)")
                             If UPG <> MsgBoxResult.Cancel Then
 
-                                Dim processStartInfo As New ProcessStartInfo(AppPath & "Upgrade_SGx2.EXE")
+                                Dim processStartInfo As New ProcessStartInfo(AppPath & "Upgrade_SGx2.exe")
                                 processStartInfo.Arguments = AppPath & UD
                                 Process.Start(processStartInfo)
 

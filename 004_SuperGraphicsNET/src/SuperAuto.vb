@@ -44,8 +44,8 @@ Public Class SuperAuto
     Private SQL_OLE_cmd2 As System.Data.SqlClient.SqlCommand
 
     Private Declare Function synenor_ProcessDownloads Lib "NS7100Multi.dll" _
-    (ByRef inFileName As String, _
-    ByRef outFileName As String) As Byte
+    (ByVal inFileName As String, _
+    ByVal outFileName As String) As Byte
 
     Public Structure EventInfo
         Dim EventType As String
@@ -56,9 +56,11 @@ Public Class SuperAuto
     Dim AllEvents(1500) As EventInfo
     Public Sub New(ByVal NSx1 As Object, ByVal NewClient As Object)
         _NewClient = NewClient
+        _UserText = Form1.txtLOCAL
     End Sub
 
     Public Function IPCall_Graph(ByVal ComLine As Object) As Boolean
+        _CallAddress = ComLine
         SA_Guid = System.Guid.NewGuid
         Dim ret2 As Boolean = False
 
@@ -517,7 +519,7 @@ Public Class SuperAuto
             End If
         End While
         If _NewClient.Connected = False Then CRCOK = False
-        Download_7100_Event = OK2GO
+        Download_7100_Event = CRCOK
     End Function
     Public Function Get_DQM()
 
@@ -567,7 +569,7 @@ Public Class SuperAuto
             OK2GO = False
             MsgBox("get_dqm" & vbCrLf & ex.Message)
         End Try
-        Get_DQM = OK2GO
+        Get_DQM = CRCOK
     End Function
     Public Function Get_Graph_Configuration() As Boolean   'Used in service menu #8, configure graph #2, configure graph #3, add customer, update customer info, configure Go3e, commissioning the graph
         Dim GraphOversampler2 As Integer
@@ -611,7 +613,7 @@ Public Class SuperAuto
                 OK2GO = False
             End If
         End While
-        Get_Graph_Configuration = OK2GO
+        Get_Graph_Configuration = CRCOK
 
     End Function
     Public Function Get_Modem_Config() As Boolean   'Called from 3 times from Peripheral Settings to update modem firmware and modem config code

@@ -1049,7 +1049,7 @@ Public Class SuperAutoSerial
                 CRCOK = False
             End If
         End While
-        Return OK2GO
+        Return CRCOK
     End Function
 
     ''' <summary>
@@ -1454,6 +1454,6 @@ Public Class SuperAutoSerial
     ''' Ansi marshals both strings as ANSI text. Check_DEM_Received treats a return value of 0 as
     ''' success.
     ''' </summary>
-    Private Declare Ansi Function synenor_ProcessDownloads Lib "NS7100Multi.dll" (ByRef inFileName As String, ByRef outFileName As String) As Byte
+    Private Declare Ansi Function synenor_ProcessDownloads Lib "NS7100Multi.dll" (ByVal inFileName As String, ByVal outFileName As String) As Byte
 
 End Class

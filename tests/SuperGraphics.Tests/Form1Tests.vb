@@ -14,6 +14,7 @@ Public MustInherit Class EventFolderTest
         Directory.CreateDirectory(Folder)
         Directory.SetCurrentDirectory(Folder)
         SaveSetting("SuperGraphics2020", "Startup", "Units", True)
+        SaveSetting("SuperGraphics2020", "Startup", "Language", "SuperGraphics.NET.English")
     End Sub
 
     ''' <summary>
