@@ -101,14 +101,14 @@ Partial Public NotInheritable Class AboutBox1
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
         ' getting previous version
-        If File.Exists(AppPath & "JICSuperGraphics.Net.exe") Then
-            Dim agree As String = MsgBox("Previous version is: " & FileVersionInfo.GetVersionInfo(AppPath & "JICSuperGraphics.Net.exe").ProductName & vbNewLine & vbNewLine _
+        If File.Exists(AppPath & "JICSuperGraphics.NET.exe") Then
+            Dim agree As String = MsgBox("Previous version is: " & FileVersionInfo.GetVersionInfo(AppPath & "JICSuperGraphics.NET.exe").ProductName & vbNewLine & vbNewLine _
             & "Donwgrade to it?", vbOKCancel + vbAbortRetryIgnore + vbMsgBoxSetForeground, langRM.GetString("EN1224"))
             If agree = vbYes Then
                 Try
                     ' The upgrader gets the DOWN.DOWN path as its argument and runs separately.
                     ' This dialog does not wait for it.
-                    Dim ops As New ProcessStartInfo(AppPath & "Upgrade_SGx2.EXE")
+                    Dim ops As New ProcessStartInfo(AppPath & "Upgrade_SGx2.exe")
                     ops.Arguments = AppPath & "DOWN.DOWN"
                     Process.Start(ops)
                 Catch ex As Exception

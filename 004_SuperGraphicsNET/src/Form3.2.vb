@@ -51,9 +51,10 @@ Partial Public Class Form3
             srX.Close()
         End If
 
-        If Lang_Change Then Form1.Get_Event(False, Path.GetFileName(FileToUse))
+        ' The event shown (if one is) is shown again in the new language.
+        If Lang_Change And FileToUse <> "" Then Form1.Get_Event(False, Path.GetFileName(FileToUse))
         ' OK (AOK True) closes the dialog after saving. Apply saves and leaves it open.
-        If AOK Then Me.Dispose()
+        If AOK Then Me.Close()
     End Function
     Private Sub CheckBox6_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox6.CheckedChanged
         ' CheckBox11 can be used only while CheckBox6 is checked. Unchecking CheckBox6 also clears
@@ -119,7 +120,7 @@ Partial Public Class Form3
 
                 ReDim Preserve Vals(Vals.Count)
                 Vals(Vals.Count - 1) = PPS
-                ListBox1.SetSelected(NumOfPP1 - 1, True)
+                ListBox1.SetSelected(NumOfPP1, True)
             End If
         Loop Until DummySTD = "N/A"
         ' The full list height is kept in LB1Hold for the hover handler. The list then collapses
@@ -141,9 +142,12 @@ Partial Public Class Form3
         Dim drivelist As New List(Of String)
         For Each drive In drives
             Dim dName As String = drive.RootDirectory.FullName
-            ' Only roots of the form "X:\" (three characters) are listed.
+            ' Only roots of the form "X:\" (three characters) are listed, or on Linux the mount
+            ' points, ending in "/" like a drive root.
             If dName.Length = 3 Then
                 drivelist.Add(dName.ToUpper)
+            ElseIf dName.StartsWith("/") Then
+                drivelist.Add(dName.TrimEnd("/") & "/")
             End If
         Next
         cmbAvailableDrives.Items.Clear()

@@ -345,11 +345,14 @@ Partial Public Class Form3
 
     ''' <summary>
     ''' sender is used late-bound, so this compiles only with Option Strict Off. It gives the four
-    ''' language pictures a raised border on hover.
+    ''' language pictures a raised border on hover. The border is set only when it differs, and
+    ''' MouseLeave keeps it while the pointer is still over the picture: under Mono a border change
+    ''' gives the picture a new window and a MouseLeave, and a change at every move made new windows
+    ''' without end, so clicks on the pictures were lost.
     ''' </summary>
     Private Sub LanguageChange_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox5.MouseMove, PictureBox4.MouseMove, PictureBox3.MouseMove, PictureBox2.MouseMove
         With sender
-            .borderstyle = BorderStyle.Fixed3D
+            If .borderstyle <> BorderStyle.Fixed3D Then .borderstyle = BorderStyle.Fixed3D
             .refresh()
         End With
     End Sub
@@ -357,7 +360,7 @@ Partial Public Class Form3
     Private Sub LanguageChange_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox5.MouseLeave, PictureBox4.MouseLeave, PictureBox3.MouseLeave, PictureBox2.MouseLeave
 
         With sender
-            .BorderStyle = BorderStyle.FixedSingle
+            If Not .ClientRectangle.Contains(.PointToClient(Cursor.Position)) Then .BorderStyle = BorderStyle.FixedSingle
             .refresh()
         End With
 

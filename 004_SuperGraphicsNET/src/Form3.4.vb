@@ -98,6 +98,7 @@ Partial Public Class Form3
                 End Try
             Next x
             'reg files read first then the text files
+            Set_Globals_FromReg()
             Set_ConfigControls()
             Get_COM_Defaults()
             Get_Addy_Defaults()

@@ -54,8 +54,7 @@ Partial Class Form3
 #Region "Forms/General/Misc."
 
     ''' <summary>
-    ''' Sets captions from langRM for the current language. The backup list is appended to without
-    ''' clearing, so each call adds six more entries.
+    ''' Sets captions from langRM for the current language; the backup list is filled anew.
     ''' </summary>
     Private Sub Set_Controls_Language()
 
@@ -88,6 +87,7 @@ Partial Class Form3
 
         ' Backup/Restore Program Settings
         '--------------------------------
+        cmbBackupItems.Items.Clear()
         cmbBackupItems.Items.Add(langRM.GetString("EN1179"))
         ' Reuses the tab caption keys (EN1064, EN1386, EN1066, EN1320), so each backup entry reads
         ' the same as its tab. The list order fixes each group's index, so keep entries in this
