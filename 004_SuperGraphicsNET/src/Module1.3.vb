@@ -376,7 +376,7 @@ Partial Module Module1
         End If
 
         For loop1 = 0 To nw - 1
-            If Not loop1 > number_of_data Then
+            If loop1 < number_of_data Then
                 data1(loop1) = (loop1)
                 ' Data is interleaved real and imaginary values. The samples are 1-based, so bin k
                 ' takes sample k+1, and positions past number_of_data are zero-padded.
@@ -419,6 +419,13 @@ Partial Module Module1
             End If
 
         Next
+        ' The channel's spectrum, with its last point and first bin, is kept for the FFT report.
+        Select Case FFTChannel
+            Case 1 : WaveLFFT = dataYp : TOPArrayL = TopArray : UnderFREQL = UnderFreq
+            Case 2 : WaveTFFT = dataYp : TOPArrayT = TopArray : UnderFREQT = UnderFreq
+            Case 3 : WaveVFFT = dataYp : TOPArrayV = TopArray : UnderFREQV = UnderFreq
+            Case 4 : WaveAFFT = dataYp : TOPArrayA = TopArray : UnderFREQA = UnderFreq
+        End Select
     End Function
     '==============================================================================================================================================================
     Public Function GPSText_Build(ByVal GPSText) As String

@@ -79,7 +79,7 @@ Partial Module Module1
         If NSMode = "0A" Or NSType = "NS5400" Then
             Dim CheckST As String
             ' A non-numeric EST leaves CheckST as Nothing, so the trigger field is empty.
-            If IsNumeric(EST) = True Then CheckST = EST & DisplayT & DisplayG & vbNewLine
+            If IsNumeric(EST) = True Then CheckST = EST & DisplayT & DisplayG
             WriteLine(1, FileToUse, EventNumber, EDate.Date, EDate.ToShortTimeString, ELPPV, ELHz, ETPPV, ETHz, EVPPV, EVHz, Format(PKVS, "###.#0"), AVPV, EdB, EAHz, EAPPV, CheckST, ATLevel, EAT, EBL, ELC, EGraph)
         End If
         If NSMode = "0B" Then

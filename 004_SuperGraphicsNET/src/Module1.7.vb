@@ -278,6 +278,49 @@ Partial Module Module1
 
 
     ''' <summary>
+    ''' Fills WaveLFFT, WaveTFFT and WaveVFFT, samples 1 to EDD * ESR, with the displacement (Disp
+    ''' True, in or mm) or the acceleration (g) of R, T and V, which ExportDispAccel writes and the
+    ''' report pages draw. Velocity is the sample times ESST / SAMP / 100 * DUConv over half of
+    ''' 2^GraphBits (in or mm per s), from the filtered waves when FilteredWave is set.
+    ''' Displacement sums it over time after taking out its mean, so a zero offset does not drift,
+    ''' and is then centred on its own mean, so a sine of v at f Hz swings v / (2 pi f) either way;
+    ''' acceleration is its change per sample over 386.4 in/s² per g.
+    ''' </summary>
+    Public Sub DispAccel_Waves(ByVal Disp As Boolean)
+        Dim N As Integer = EDD * ESR
+        Dim VelPerCount As Double = ESST / SAMP / 100 * DUConv / (2 ^ GraphBits / 2)
+        Dim Waves()() As Double = If(FilteredWave, {WaveLF, WaveTF, WaveVF}, {WaveL, WaveT, WaveV})
+        Dim Result(2)() As Double
+        For c As Integer = 0 To 2
+            Dim Vals(N) As Double
+            Dim Mean As Double = 0
+            For x As Integer = 1 To N
+                Mean += Waves(c)(x) * VelPerCount / N
+            Next
+            Dim Acc As Double = 0
+            Dim DispMean As Double = 0
+            For x As Integer = 1 To N
+                If Disp Then
+                    Acc += (Waves(c)(x) * VelPerCount - Mean) / ESR
+                    Vals(x) = Acc
+                    DispMean += Acc / N
+                ElseIf x > 1 Then
+                    Vals(x) = (Waves(c)(x) - Waves(c)(x - 1)) * VelPerCount * ESR / (386.4 * DUConv)
+                End If
+            Next
+            If Disp Then
+                For x As Integer = 1 To N
+                    Vals(x) -= DispMean
+                Next
+            End If
+            Result(c) = Vals
+        Next
+        WaveLFFT = Result(0)
+        WaveTFFT = Result(1)
+        WaveVFFT = Result(2)
+    End Sub
+
+    ''' <summary>
     ''' Returns the path actually written, or "" when the user cancelled the folder choice.
     ''' </summary>
     Function ExportDispAccel(ByVal CSVExportName, ByVal ExportType) As String

@@ -189,7 +189,8 @@ Module Module1
     Public nw As Integer 'Number of points in each half FFT
     'General field range coefficients
 
-    Public lowfrq, highfrq As Integer
+    ' The analyse window's track bars start at 1 and 256 Hz; the FFT report run before it uses these.
+    Public lowfrq As Integer = 1, highfrq As Integer = 256
 
     'Other coeefficients
 

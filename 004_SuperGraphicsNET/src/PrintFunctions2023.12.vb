@@ -63,10 +63,10 @@ Partial Public Class PrintFunctions2023
                     minIndex = i
                 End If
             Next
-            ' Integer division (\) rounds both operands to whole numbers. For example,
-            ' number_of_data 2048 and ESR 1024 give a divisor of 2, then 2048 \ 2 = 1024 and 1024
-            ' \ 2 = 512. With tnum 1024, minXd is then 1.
-            minYd = (number_of_data \ (number_of_data / EDD / ESR * EDD)) \ 2
+            ' The samples over the seconds they span give ESR, halved as FFTRoutine halves it. For
+            ' example, number_of_data 1280 over 1.25 s gives 1024 and 512; with tnum 1024, minXd is
+            ' then 1, the bin width in Hz.
+            minYd = (number_of_data / (number_of_data / EDD / ESR * EDD)) \ 2
             minXd = minYd * 2 / tnum
             Xoffset = minXd
             ShiftY = minIndex * minXd + underfreq * minXd

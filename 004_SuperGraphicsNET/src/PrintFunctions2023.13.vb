@@ -62,7 +62,7 @@ Partial Public Class PrintFunctions2023
         ROi = CInt(SH * 2)
 
 
-        WAdispS = DataConversion.Global_Calculations("SeismicScale", ASH, IIf(DisplayG = "", 1, DUConv)) & DisplayT & DisplayG & "/div"
+        WAdispS = DataConversion.Global_Calculations("SeismicScale", Module1.SH, IIf(DisplayG = "", 1, DUConv)) & DisplayT & DisplayG & "/div"
         MSGout = langRM.GetString("EN1218") & ": " & WAdispS
         MS = NineItalicFont.MeasureString(MSGout)
         g.canvas.DrawString(MSGout, NineItalicFont, PdfBrushes.Black, (PW * 0.1), (PH * 0.53))
@@ -157,7 +157,7 @@ Partial Public Class PrintFunctions2023
                     Case 0
                         rot = WL(ia)
 
-                        i = ASH
+                        i = Module1.SH
                         HPVL = rot
                         SGT = i
                         ' This is the y within the band: tld / 2 is the midline, and a full-scale
@@ -186,7 +186,7 @@ Partial Public Class PrintFunctions2023
                     Case 1
                         rot = WT(ia)
 
-                        i = ASH
+                        i = Module1.SH
                         HPVT = rot
                         SGT = i
                         GRT = tld / 2 + (rot / (2 ^ GraphBits)) * tld * SGT
@@ -206,7 +206,7 @@ Partial Public Class PrintFunctions2023
                     Case 2
                         rot = WV(ia)
 
-                        i = ASH
+                        i = Module1.SH
                         HPVV = rot
                         SGT = i
                         GRV = tld / 2 + (rot / (2 ^ GraphBits)) * tld * SGT
@@ -647,21 +647,14 @@ Partial Public Class PrintFunctions2023
     End Function
 
     ''' <summary>
-    ''' Velocity is the sample times ESST / SAMP / 100 * DUConv over half of 2^GraphBits (in or mm
-    ''' per s). Displacement sums it over time after taking out its mean, so a zero offset does not
-    ''' drift; acceleration is its change per sample over 386.4 in/s² per g. Each row is scaled to
-    ''' its own peak, which is printed beside it.
+    ''' The displacement or acceleration DispAccel_Waves works out, of the samples shown. Each row
+    ''' is scaled to its own peak, which is printed beside it.
     ''' </summary>
     Private Sub Draw_DispAccel_Rows(ByVal g As Object, ByVal Disp As Object, ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal RowH As Single, ByVal Pitch As Single)
-        Dim Waves()() As Double
-        If FilteredWave Then
-            Waves = {WaveLF, WaveTF, WaveVF}
-        Else
-            Waves = {WaveL, WaveT, WaveV}
-        End If
+        DispAccel_Waves(Disp)
+        Dim Waves()() As Double = {WaveLFFT, WaveTFFT, WaveVFFT}
         Dim ChanPen() As PdfPen = {BL, BT, BV}
         Dim ChanBrush() As PdfBrush = {PdfBrushes.Orange, PdfBrushes.Green, PdfBrushes.Red}
-        Dim VelPerCount As Double = ESST / SAMP / 100 * DUConv / (2 ^ GraphBits / 2)
         Dim Zs, Zf As Integer
         If Zooming = False Then
             Zs = 1
@@ -672,19 +665,9 @@ Partial Public Class PrintFunctions2023
         End If
         For c As Integer = 0 To 2
             Dim Vals(Zf - Zs) As Double
-            Dim Mean As Double = 0
-            For x As Integer = Zs To Zf
-                Mean += Waves(c)(x) * VelPerCount / (Zf - Zs + 1)
-            Next
-            Dim Acc As Double = 0
             Dim Peak As Double = 0
             For x As Integer = Zs To Zf
-                If Disp Then
-                    Acc += (Waves(c)(x) * VelPerCount - Mean) / ESR
-                    Vals(x - Zs) = Acc
-                ElseIf x > Zs Then
-                    Vals(x - Zs) = (Waves(c)(x) - Waves(c)(x - 1)) * VelPerCount * ESR / (386.4 * DUConv)
-                End If
+                Vals(x - Zs) = Waves(c)(x)
                 Peak = Math.Max(Peak, Math.Abs(Vals(x - Zs)))
             Next
             Dim RowTop As Single = Top + Pitch * c

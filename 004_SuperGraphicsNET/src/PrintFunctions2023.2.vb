@@ -41,6 +41,7 @@ Partial Public Class PrintFunctions2023
                 LandStats(g, ScaleX, ScaleY)
 
             Case "W"
+                PortWave(g, ScaleX, ScaleY)
             Case "B"
                 PortBar(g, ScaleX, ScaleY)
                 PortBOM(g, ScaleX, ScaleY)

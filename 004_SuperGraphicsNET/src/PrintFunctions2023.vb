@@ -204,8 +204,9 @@ Partial Public Class PrintFunctions2023
                 LandWave(g, PageWidth, PageHeight)
                 LandDispAccel(g, PageWidth, PageHeight, False)
                 LandStats(g, PageWidth, PageHeight)
-            ' "W" leaves the page with only what LandNewPage drew.
             Case "W"
+                LandWave(g, PageWidth, PageHeight)
+                LandStats(g, PageWidth, PageHeight)
             Case "B"
                 LandBar(g, PageWidth, PageHeight)
                 LandBOM(g, PageWidth, PageHeight)
