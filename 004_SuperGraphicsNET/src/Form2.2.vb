@@ -98,21 +98,17 @@ Partial Public Class Form2
     End Sub
 #Region "Zoom Sub"
     Private Function ZOOM_Store()
-        ' A selection of zero width would give an empty sample range, so it is ignored.
-        If LastX = StartX Then
+        ' A selection of zero width would give an empty sample range, and ZOOMArray holds levels
+        ' up to 4, so either is ignored.
+        If LastX = StartX Or ZAP >= 4 Then
             Exit Function
         End If
-        ZCounter += 1
+        ' The selection is made on the view at level ZAP, so it becomes the next level and any
+        ' deeper levels are dropped.
+        ZCounter = ZAP + 1
         ZAP = ZCounter
         ZoomBox.Text = "Zoom " & ZAP & " of " & ZCounter
-        ' Only levels 1 to 4 are stored. Past that the zoom controls are disabled and the
-        ' selection is not recorded.
-        If ZCounter > 4 Then
-            ZoomBox.Enabled = False
-            Exit Function
-        Else
-            ZoomBox.Enabled = True
-        End If
+        ZoomBox.Enabled = True
         ScaleBox.Enabled = False
         ZOOMArray(ZCounter, 0) = StartX
         ZOOMArray(ZCounter, 1) = LastX
@@ -124,6 +120,27 @@ Partial Public Class Form2
         ZOOMArrayData(ZCounter, 1) = ZOOMArrayData(ZCounter - 1, 0) + (LastX / GSW) * (ZOOMArrayData(ZCounter - 1, 1) - ZOOMArrayData(ZCounter - 1, 0))
 
     End Function
+
+    Private Sub PBAnalyze_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBAnalyze.MouseDown
+        StartX = e.X
+        ZoomStarted = True
+    End Sub
+
+    ''' <summary>
+    ''' The span dragged across the graph (0 to GSW, the calibration strip left out) is stored as
+    ''' the next zoom level and shown; Zooming makes Zoom_Wave take its samples from it.
+    ''' </summary>
+    Private Sub PBAnalyze_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PBAnalyze.MouseUp
+        If Not ZoomStarted Then Exit Sub
+        ZoomStarted = False
+        ' PBGraphs_MouseMove sets GSW to the width of a BOM plot.
+        GSW = PBAnalyze.Width * 0.9
+        Dim X1 As Single = Min(StartX, GSW), X2 As Single = Min(Max(e.X, 0), GSW)
+        StartX = Min(X1, X2) : LastX = Max(X1, X2)
+        Zooming = True
+        Call ZOOM_Store()
+        If NSMode = "0B" Then Call Zoom_Bar() Else Call Zoom_Wave()
+    End Sub
 #End Region
     Private Function Zoom_Wave()
         Dim D, E, i, j, K, L, M, N, X, Z, Samp As Integer, TS As Single
@@ -331,11 +348,12 @@ Partial Public Class Form2
             If FilteredWave = True Then Filt_Stats(4)
         End If
 
-        ' A start angle of 360 with a sweep of 360 draws a full circle.
-        P.DrawPie(New Pen(Color.Red), In_SW, In_SH, 5, 5, 360, 360)
-        P.DrawPie(New Pen(Color.Red), In_IW, In_PH, 5, 5, 360, 360)
-        P.DrawPie(New Pen(Color.Red), In_JW, In_QH, 5, 5, 360, 360)
-        P.DrawPie(New Pen(Color.Red), In_X, In_XH, 5, 5, 360, 360)
+        ' A start angle of 360 with a sweep of 360 draws a full circle; a channel not drawn has no
+        ' peak to mark.
+        If In_EH > 0 Then P.DrawPie(New Pen(Color.Red), In_SW, In_SH, 5, 5, 360, 360)
+        If In_IH > 0 Then P.DrawPie(New Pen(Color.Red), In_IW, In_PH, 5, 5, 360, 360)
+        If In_JH > 0 Then P.DrawPie(New Pen(Color.Red), In_JW, In_QH, 5, 5, 360, 360)
+        If In_KH > 0 Then P.DrawPie(New Pen(Color.Red), In_X, In_XH, 5, 5, 360, 360)
 
         'PBGRAPHS ANALYTICS 
         Call Draw_Cal()
@@ -343,6 +361,8 @@ Partial Public Class Form2
 
         'Draw Changes
         PBAnalyze.Refresh()
+        ' The arrows show whether ZAP can step back or forward.
+        ZoomBox.Refresh()
         Cursor.Current = Cursors.Default
     End Function
 End Class

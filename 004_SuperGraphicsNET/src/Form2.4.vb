@@ -118,6 +118,8 @@ Partial Public Class Form2
         ' The event list in Form1 is reloaded only when RefreshEvents was set while this window
         ' was open.
         If RefreshEvents = True Then Form1.LoadEvents()
+        ' The zoom belongs to this window; the main window's reports take the whole event.
+        Zooming = False
     End Sub
     Private Sub Form2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
     End Sub

@@ -201,14 +201,14 @@ Partial Public Class Form2
                     If Abs(Wave(Samp)) > Abs(Wave(PK)) Then PK = Samp
                 Next Samp
                 ' The half cycle is the run of samples of the peak's sign around it, as
-                ' CalcPPVFreq counts it; it lasts half a period.
+                ' CalcPPVFreq counts it; it lasts half a period, and may run past the view.
                 Cyc = 1
                 Samp = PK - 1
-                Do While Samp >= D AndAlso Sign(Wave(Samp)) = Sign(Wave(PK))
+                Do While Samp >= 1 AndAlso Sign(Wave(Samp)) = Sign(Wave(PK))
                     Cyc += 1 : Samp -= 1
                 Loop
                 Samp = PK + 1
-                Do While Samp <= E AndAlso Sign(Wave(Samp)) = Sign(Wave(PK))
+                Do While Samp <= EDD * ESR AndAlso Sign(Wave(Samp)) = Sign(Wave(PK))
                     Cyc += 1 : Samp += 1
                 Loop
                 If Ch = 4 Then
@@ -329,6 +329,7 @@ Partial Public Class Form2
         Next Ch
 
         PBAnalyze.Refresh()
+        ZoomBox.Refresh()
         Cursor.Current = Cursors.Default
     End Function
 

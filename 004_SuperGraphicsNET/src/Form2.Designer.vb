@@ -451,6 +451,7 @@ Partial Class Form2
         Me.btnFiltOK.Size = New System.Drawing.Size(45, 38)
         Me.btnFiltOK.TabIndex = 6
         Me.btnFiltOK.UseVisualStyleBackColor = False
+        Me.btnFiltOK.Text = "OK"
         '
         'btnFiltCancel
         '
@@ -466,6 +467,7 @@ Partial Class Form2
         Me.btnFiltCancel.Size = New System.Drawing.Size(45, 38)
         Me.btnFiltCancel.TabIndex = 5
         Me.btnFiltCancel.UseVisualStyleBackColor = False
+        Me.btnFiltCancel.Text = "X"
         '
         'lblOrder
         '

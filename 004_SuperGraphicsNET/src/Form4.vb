@@ -546,8 +546,8 @@ Public Class Form4
 
     Private Sub ComboBox3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
         If cbo3_Ignore = False Then
-            Dim BLItem As String = CType(ComboBox3.Text.Substring(0, InStr(1, ComboBox3.Text, " - ")), String)
-            Dim gow As String = Path.GetDirectoryName(_Dump_ReportFile) & "\" & ComboBox3.Text.Substring(0, InStr(1, ComboBox3.Text, " - "))
+            Dim BLItem As String = CType(ComboBox3.Text.Substring(0, InStr(1, ComboBox3.Text, " - ") - 1), String)
+            Dim gow As String = Path.Combine(Path.GetDirectoryName(_Dump_ReportFile), BLItem)
             If Path.GetFileName(gow) = "" Then
                 Exit Sub
             End If
@@ -602,7 +602,7 @@ Public Class Form4
 
         For Each sInfo In LiveInfo ' Check each "User Saved" file.
             If Date.Compare(sInfo.CreationTime.Date, Dtime) = 0 Then ' Add to display list if the date matches.
-                Dim MyParser As New FileIO.TextFieldParser(Path.GetDirectoryName(_Dump_ReportFile) & "\" & sInfo.ToString)
+                Dim MyParser As New FileIO.TextFieldParser(sInfo.FullName)
                 ReadCount = 0
                 ' Only lines that are not Nothing are counted, so an empty file is listed as 0
                 ' bars.
@@ -612,7 +612,7 @@ Public Class Form4
                         ReadCount = ReadCount + 1
                     End If
                 Loop Until MyParser.EndOfData = True
-                ComboBox3.Items.Add(sInfo.ToString & " - " & CType(ReadCount, String) & " bars") ' Add file info to list for user to view.
+                ComboBox3.Items.Add(sInfo.Name & " - " & CType(ReadCount, String) & " bars") ' Add file info to list for user to view.
 
             End If
         Next

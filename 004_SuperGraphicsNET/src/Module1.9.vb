@@ -109,9 +109,9 @@ Partial Module Module1
                 Dim strOutput As String = "        "
 
 
-                ' Every non-digit is stripped, so "12.5" becomes 125, and an empty or letters-only
+                ' The unit the box carries ("120ft") is stripped, and an empty or letters-only
                 ' entry leaves the field as spaces.
-                txtDistance = Regex.Replace(txtDistance, "\D", "")
+                txtDistance = Regex.Replace(txtDistance, "[^\d.]", "")
                 ' When DisplayU is False the entry is taken as metres and stored in feet, times
                 ' 100, as an 8-digit hex value. For example, 120 gives 393.7008, then 39370, then
                 ' "000099CA", written as bytes 00 00 99 CA.
@@ -130,7 +130,7 @@ Partial Module Module1
                     bArraytmp(pointertolist + (k \ 2 + 1) - 1) = HEX2DEC(Mid$(strOutput, k, 2))
                 Next k
                 strOutput = "        " 'now weight
-                txtWeightPD = Regex.Replace(txtWeightPD, "\D", "")
+                txtWeightPD = Regex.Replace(txtWeightPD, "[^\d.]", "")
                 ' Same scheme with kilograms to pounds: 50 gives 110.2311, then 11023, then
                 ' "00002B0F".
                 If IsNumeric(txtWeightPD) And Not DisplayU Then txtWeightPD = txtWeightPD * 2.2046226
