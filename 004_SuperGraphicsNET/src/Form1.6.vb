@@ -23,6 +23,7 @@ Partial Class Form1
         Analyse.Name = sender.Tag
         If sender Is mnuHeader Then Analyse.ActiveControl = Analyse.txtCompany
         Analyse.ShowDialog(Me)
+        Analyse.Dispose()
     End Sub
 
     ''' <summary>
