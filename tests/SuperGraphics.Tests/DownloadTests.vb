@@ -59,14 +59,6 @@ Public Class DownloadTests
         Answer.Wait()
     End Sub
 
-    Private Shared Function Xdotool(ByVal args As String) As String
-        Using x = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim s As String = x.StandardOutput.ReadToEnd()
-            x.WaitForExit()
-            Return s.Trim()
-        End Using
-    End Function
-
     Private Shared Function Count(ByVal Text As String, ByVal Part As String) As Integer
         Return (Text.Length - Text.Replace(Part, "").Length) \ Part.Length
     End Function

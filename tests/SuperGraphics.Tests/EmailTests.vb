@@ -121,14 +121,6 @@ Public Class EmailTests
             End Sub)
     End Function
 
-    Private Shared Function Xdotool(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim out As String = p.StandardOutput.ReadToEnd
-            p.WaitForExit()
-            Return out
-        End Using
-    End Function
-
     ''' <summary>
     ''' An SMTP server on 127.0.0.1 that accepts one message and keeps its recipients and data.
     ''' </summary>

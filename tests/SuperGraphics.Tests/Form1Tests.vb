@@ -27,6 +27,15 @@ Public MustInherit Class EventFolderTest
         Return f
     End Function
 
+    ''' <summary>Runs xdotool on the test's display; gives what it printed, trimmed.</summary>
+    Protected Shared Function Xdotool(ByVal args As String) As String
+        Using x = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim s As String = x.StandardOutput.ReadToEnd()
+            x.WaitForExit()
+            Return s.Trim()
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Directory.SetCurrentDirectory(Previous)
         Directory.Delete(Folder, True)

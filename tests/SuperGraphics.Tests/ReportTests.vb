@@ -165,12 +165,4 @@ Public Class ReportTests
                 Xdotool("windowfocus --sync " & id & " key Return")
             End Sub)
     End Function
-
-    Private Shared Function Xdotool(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim out As String = p.StandardOutput.ReadToEnd
-            p.WaitForExit()
-            Return out
-        End Using
-    End Function
 End Class

@@ -75,14 +75,6 @@ Public Class UpgradeTests
         Return Xdotool("search --maxdepth 1 --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    Private Shared Function Xdotool(ByVal args As String) As String
-        Using x = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim s As String = x.StandardOutput.ReadToEnd()
-            x.WaitForExit()
-            Return s.Trim()
-        End Using
-    End Function
-
     <Fact>
     Public Sub ChoosingReleaseDownloadsTheServedBuildToAppPath()
         Upgrade(RELEASE, "SGx2_BETA.exe", "SGx2_RLS.exe")
