@@ -404,12 +404,6 @@ Partial Public Class Form2
                 FFTRoutine(False, Ch)
                 ' FFTRoutine's bin width; point M of dataYp is bin M + UnderFreq.
                 df = (ESR \ 2) * 2 / nw
-                Select Case Ch
-                    Case 1 : WaveLFFT = dataYp.Clone() : TOPArrayL = TopArray : UnderFREQL = UnderFreq
-                    Case 2 : WaveTFFT = dataYp.Clone() : TOPArrayT = TopArray : UnderFREQT = UnderFreq
-                    Case 3 : WaveVFFT = dataYp.Clone() : TOPArrayV = TopArray : UnderFREQV = UnderFreq
-                    Case 4 : WaveAFFT = dataYp.Clone() : TOPArrayA = TopArray : UnderFREQA = UnderFreq
-                End Select
                 MaxY = 0
                 PkF = 0
                 For M = 0 To TopArray
