@@ -118,7 +118,8 @@ Partial Module Module1
                 If synenorChk = 0 Then FileToUse = "C:\SUPERGRAPHICS2020\SUPERFILE.TMP"
                 If synenorChk = 0 Or synenorChk = 1 Then SummaryFile = New System.IO.FileStream(FileToUse, IO.FileMode.Open, IO.FileAccess.Read)  'We open it again, to re-read the file.
                 Dim fileContent As String = ""
-                Dim fileLength As Integer = FileLen(FileToUse)
+                ' The open file's length: under Mono, FileLen takes no backslash path.
+                Dim fileLength As Integer = SummaryFile.Length
                 Dim b(fileLength) As Byte
                 SummaryFile.Read(b, 0, fileLength)
                 SummaryFile.Close()

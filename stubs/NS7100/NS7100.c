@@ -9,17 +9,7 @@
 #include <stdlib.h>
 #include <string.h>
 
-/* Paths arrive from VB with backslashes (Application.StartupPath & "\x.TMP"). */
-static FILE *open_path(const char *name, const char *mode)
-{
-    char *p = strdup(name), *c;
-    FILE *f;
-    for (c = p; *c; c++)
-        if (*c == '\\') *c = '/';
-    f = fopen(p, mode);
-    free(p);
-    return f;
-}
+#include "open_path.h"
 
 /* Looks in the 734 header bytes the loader reads. */
 static int has_mark(const unsigned char *b, long n, const char *mark, int k)

@@ -212,8 +212,9 @@ Module Unit
     ''' <summary>
     ''' DEM request: DEMx0000000048, the CRC as 8 hex digits, 16 characters, the event number as 6
     ''' digits and 9999. The CRC covers the request with 00000000 in its place and the last 10
-    ''' digits as 5 bytes. The event is sent after DEMx01 and ends with CR LF; a request that does
-    ''' not check out, or names no event held, gets DEMx 00 "43" 00.
+    ''' digits as 5 bytes. The event is sent after DEMx01 and ends with CR LF (the framing that
+    ''' stubs/NS7100Multi takes off); a request that does not check out, or names no event held,
+    ''' gets DEMx 00 "43" 00.
     ''' </summary>
     Private Function Download(ByVal Cmd As String) As String
         Dim Refused As String = vbCrLf & "DEMx" & ChrW(0) & "43" & ChrW(0) & vbCrLf

@@ -76,7 +76,10 @@ Public Class DownloadTests
             Dim names = f.EventsList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(n) n).ToArray
             Assert.Equal({"SG7TEST-1.NSZ", "SG7TEST-2.NSZ", "SG7TEST-3.NSZ"}, names)
             For N As Integer = 2 To 3
+                ' Saved as the unit holds it, so it loads as a wave event.
+                Assert.Equal(File.ReadAllBytes(Path.Combine(Folder, "unit", "E" & N & ".NSZ")), File.ReadAllBytes(Path.Combine(Folder, "SG7TEST-" & N & ".NSZ")))
                 Assert.True(f.Get_Event(False, "SG7TEST-" & N & ".NSZ"))
+                Assert.Equal("0A", NSMode)
                 Assert.Equal(N, CInt(EventNumber))
                 Assert.Equal(1.0, CDbl(ELPPV), 3)
                 Assert.Equal(0.5, CDbl(ETPPV), 3)

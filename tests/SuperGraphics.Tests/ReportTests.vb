@@ -42,14 +42,17 @@ Public Class ReportTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub CsvOfEachEventHoldsTheWaveSamplesAndTheBarIntervals()
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub CsvOfEachEventHoldsTheWaveSamplesAndTheBarIntervals(ByVal Summary As Boolean)
         EventFiles.WriteNS8Wave(Path.Combine(Folder, "W.NS8"))
         EventFiles.WriteNS8Bar(Path.Combine(Folder, "B.NS8"))
+        Directory.CreateDirectory("C:/SUPERGRAPHICS2020") ' the program's own folder as the bar export names it; start.sh links it
         Using f = StartForm1()
             Tick(f, "W.NS8", "B.NS8")
-            ' The bar export asks for its layout: No is Detail.
-            Dim box = Answer(langRM.GetString("EN1084") & "/" & langRM.GetString("EN1187") & "/" & langRM.GetString("EN1122"), "Tab")
+            ' The bar export asks for its layout: Yes is Summary, No is Detail.
+            Dim box = Answer(langRM.GetString("EN1084") & "/" & langRM.GetString("EN1187") & "/" & langRM.GetString("EN1122"), If(Summary, "", "Tab"))
             f.mnuExportCSV.PerformClick()
             Assert.True(box.Wait(30000))
             ' Time, dB, air, then R, T and V in in/s, the samples' sign inverted.
@@ -57,10 +60,18 @@ Public Class ReportTests
             Dim At16 = Samples.First(Function(r) r(0) = "0.015625")
             Assert.Equal({-1.0, 0.0, -0.177}, At16.Skip(3).Take(3).Select(Function(v) Math.Round(CDbl(Val(v)), 3)).ToArray)
             Assert.Equal(1280, Samples.Count(Function(r) r.Length = 10 AndAlso IsNumeric(r(0))))
-            ' Interval number, time, air dB and pressure, then R, T, V and vector sum peaks in in/s.
-            Dim Bars = Rows("B.CSV", "").Where(Function(r) r.Length = 8 AndAlso IsNumeric(r(0))).ToArray
-            Assert.Equal({"1", "2", "3", "4"}, Bars.Select(Function(r) r(0)).ToArray)
-            Assert.Equal({1.0, 0.5, 0.25}, Bars(3).Skip(4).Take(3).Select(Function(v) CDbl(Val(v))).ToArray)
+            If Summary Then
+                ' One row for the event's one block: number, time, air dB, then R, T and V peaks
+                ' (each with its frequency and time) and the vector sum, in in/s.
+                Dim Block = Rows("B.CSV", "").Where(Function(r) r.Length = 16 AndAlso IsNumeric(r(0))).Single
+                Assert.Equal({"1", "10:20:30", "94"}, Block.Take(3).ToArray)
+                Assert.Equal({1.0, 0.5, 0.25, 1.146}, {Block(6), Block(9), Block(12), Block(15)}.Select(Function(v) CDbl(Val(v))).ToArray)
+            Else
+                ' Interval number, time, air dB and pressure, then R, T, V and vector sum peaks in in/s.
+                Dim Bars = Rows("B.CSV", "").Where(Function(r) r.Length = 8 AndAlso IsNumeric(r(0))).ToArray
+                Assert.Equal({"1", "2", "3", "4"}, Bars.Select(Function(r) r(0)).ToArray)
+                Assert.Equal({1.0, 0.5, 0.25}, Bars(3).Skip(4).Take(3).Select(Function(v) CDbl(Val(v))).ToArray)
+            End If
             Assert.Equal(0, f.EventsList.CheckedItems.Count)
         End Using
     End Sub
@@ -149,8 +160,8 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>
-    ''' Answers the next window titled as given as a user would: presses the keys given, types the
-    ''' text given, if any, then presses Return.
+    ''' Answers the next window titled as given as a user would: presses the keys given, if any,
+    ''' types the text given, if any, then presses Return.
     ''' </summary>
     Private Shared Function Answer(ByVal title As String, ByVal keys As String, Optional ByVal typed As String = "") As Task
         Return Task.Run(
@@ -160,7 +171,7 @@ Public Class ReportTests
                     id = Xdotool("search --onlyvisible --name ""^" & title & "$""").Split(ControlChars.Lf)(0).Trim
                     If id = "" Then Threading.Thread.Sleep(200)
                 Loop
-                Xdotool("windowfocus --sync " & id & " key --delay 100 " & keys)
+                If keys <> "" Then Xdotool("windowfocus --sync " & id & " key --delay 100 " & keys)
                 If typed <> "" Then Xdotool("windowfocus --sync " & id & " type --delay 30 """ & typed & """")
                 Xdotool("windowfocus --sync " & id & " key Return")
             End Sub)
