@@ -282,8 +282,8 @@ Partial Module Module1
     ''' True, in or mm) or the acceleration (g) of R, T and V, which ExportDispAccel writes and the
     ''' report pages draw. Velocity is the sample times ESST / SAMP / 100 * DUConv over half of
     ''' 2^GraphBits (in or mm per s), from the filtered waves when FilteredWave is set.
-    ''' Displacement sums it over time after taking out its mean, so a zero offset does not drift,
-    ''' and is then centred on its own mean, so a sine of v at f Hz swings v / (2 pi f) either way;
+    ''' Displacement sums it over time and is then centred between its highest and lowest values,
+    ''' so a sine of v at f Hz swings v / (2 pi f) either way, over whole cycles or part cycles;
     ''' acceleration is its change per sample over 386.4 in/s² per g.
     ''' </summary>
     Public Sub DispAccel_Waves(ByVal Disp As Boolean)
@@ -293,24 +293,19 @@ Partial Module Module1
         Dim Result(2)() As Double
         For c As Integer = 0 To 2
             Dim Vals(N) As Double
-            Dim Mean As Double = 0
-            For x As Integer = 1 To N
-                Mean += Waves(c)(x) * VelPerCount / N
-            Next
             Dim Acc As Double = 0
-            Dim DispMean As Double = 0
             For x As Integer = 1 To N
                 If Disp Then
-                    Acc += (Waves(c)(x) * VelPerCount - Mean) / ESR
+                    Acc += Waves(c)(x) * VelPerCount / ESR
                     Vals(x) = Acc
-                    DispMean += Acc / N
                 ElseIf x > 1 Then
                     Vals(x) = (Waves(c)(x) - Waves(c)(x - 1)) * VelPerCount * ESR / (386.4 * DUConv)
                 End If
             Next
             If Disp Then
+                Dim Middle As Double = (Vals.Skip(1).Max + Vals.Skip(1).Min) / 2
                 For x As Integer = 1 To N
-                    Vals(x) -= DispMean
+                    Vals(x) -= Middle
                 Next
             End If
             Result(c) = Vals

@@ -41,10 +41,11 @@ Module EventFiles
     End Function
 
     ''' <summary>
-    ''' NS8 wave event (.NS8, NSMode "0A"); see WriteNS7Wave for what loads.
+    ''' NS8 wave event (.NS8, NSMode "0A"); see WriteNS7Wave for what loads. rHz sets the
+    ''' frequency of the R sine alone (the header keeps ELHz 16.0).
     ''' </summary>
-    Public Sub WriteNS8Wave(ByVal path As String, Optional ByVal eventNumber As Integer = 1, Optional ByVal graph As String = "SG8TEST")
-        WriteWave(path, True, eventNumber, graph)
+    Public Sub WriteNS8Wave(ByVal path As String, Optional ByVal eventNumber As Integer = 1, Optional ByVal graph As String = "SG8TEST", Optional ByVal rHz As Integer = 16)
+        WriteWave(path, True, eventNumber, graph, rHz)
     End Sub
 
     ''' <summary>
@@ -61,14 +62,14 @@ Module EventFiles
         WriteWave(path, False, eventNumber, graph)
     End Sub
 
-    Private Sub WriteWave(ByVal path As String, ByVal ns8 As Boolean, ByVal eventNumber As Integer, ByVal graph As String)
+    Private Sub WriteWave(ByVal path As String, ByVal ns8 As Boolean, ByVal eventNumber As Integer, ByVal graph As String, Optional ByVal rHz As Integer = 16)
         Dim k As Integer = If(ns8, 64, 4), vs As Long = 0
         Dim b() As Byte = Header(ns8, &HA, S + 696 + 1280 * 8, eventNumber, graph)
         Put(b, 160, 5 * k, 4) : Put(b, 169, 1, 3) : Put(b, 174, 256)
         Put(b, 486, 40) : Put(b, 498, 160) : Put(b, 522, 320) : Put(b, 510, 80)
         For i As Integer = 0 To 1279
             ' Records hold A, L, V, T as half-scale minus the sample.
-            Dim w() As Long = {Sine(k, 4, i), Sine(100 * k, 16, i), Sine(25 * k, 8, i), Sine(50 * k, 32, i)}
+            Dim w() As Long = {Sine(k, 4, i), Sine(100 * k, rHz, i), Sine(25 * k, 8, i), Sine(50 * k, 32, i)}
             For c As Integer = 0 To 3
                 Put(b, 696 + i * 8 + c * 2, 512 * k - w(c))
             Next

@@ -92,15 +92,20 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' R is 1 in/s at Hz: 12.5 cycles of 10 Hz in the record's 1.25 s, 20 of 16 Hz. Its
+    ''' displacement swings 1 / (2π Hz) in, its acceleration 2π Hz / 386.4 g.
+    ''' </summary>
     <Theory>
-    <InlineData(True, 0.00995)>
-    <InlineData(False, 0.26)>
-    Public Sub DisplacementOrAccelerationOfASineHasItsAmplitude(ByVal Disp As Boolean, ByVal Peak As Double)
-        EventFiles.WriteNS8Wave(Path.Combine(Folder, "W.NS8"))
+    <InlineData(True, 10)>
+    <InlineData(False, 16)>
+    Public Sub DisplacementOrAccelerationOfASineHasItsAmplitude(ByVal Disp As Boolean, ByVal Hz As Integer)
+        Dim Peak As Double = If(Disp, 1 / (2 * Math.PI * Hz), 2 * Math.PI * Hz / 386.4)
+        EventFiles.WriteNS8Wave(Path.Combine(Folder, "W.NS8"), rHz:=Hz)
         Using f = StartForm1()
             Tick(f, "W.NS8")
             If Disp Then f.mnuExportDisp.PerformClick() Else f.mnuExportAccel.PerformClick()
-            ' Time, then R, T and V: R is 1 in/s at 16 Hz.
+            ' Time, then R, T and V.
             Dim Samples = Rows(IIf(Disp, "W_DISP.CSV", "W_ACCEL.CSV"), "").Where(Function(r) r.Length = 4 AndAlso IsNumeric(r(0))).ToArray
             Assert.Equal(1280, Samples.Length)
             Assert.InRange(Samples.Max(Function(r) Math.Abs(CDbl(Val(r(1))))), Peak * 0.99, Peak * 1.01)
@@ -145,9 +150,13 @@ Public Class ReportTests
     <InlineData("L", True, 1)>
     Public Sub PdfReportHoldsTheEventsPages(ByVal Kind As String, ByVal Portrait As Boolean, ByVal Pages As Integer)
         If Kind = "B" Then EventFiles.WriteNS8Bar(Path.Combine(Folder, "E.NS8")) Else EventFiles.WriteNS8Wave(Path.Combine(Folder, "E.NS8"))
+        ' The table of events also lists an NS7 event ticked after it.
+        If Kind = "L" Then EventFiles.WriteNS7Wave(Path.Combine(Folder, "F.NSZ"), 2)
         Dim Saved As String = Path.Combine(Folder, "out.pdf")
         Using f = StartForm1()
-            Tick(f, "E.NS8")
+            ' Listed by name, as the name heading sorts them, so the NS7 event is loaded last.
+            f.EventsList.Sorting = SortOrder.Ascending
+            Tick(f, "E.NS8", "F.NSZ")
             f.mnuPDFPortrait.Checked = Portrait
             Dim box = Answer("Save PDF report", "ctrl+a BackSpace", Saved)
             f.mnuPDF.DropDownItems.Cast(Of ToolStripItem).First(Function(i) Kind.Equals(i.Tag)).PerformClick()
@@ -156,6 +165,15 @@ Public Class ReportTests
             Assert.StartsWith("%PDF-", Pdf)
             Assert.EndsWith("%%EOF", Pdf.TrimEnd())
             Assert.Equal(Pages, Regex.Matches(Pdf, "/Type\s*/Page\b").Count)
+            If Kind = "L" Then
+                ' A row an event, read by pdftotext: number, kind, unit, file, R, T, V, air, vector
+                ' sum; each holds its own R peak and vector sum, whatever the other's kind.
+                Using x = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Saved & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim Events = x.StandardOutput.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" (W) ")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray
+                    Assert.Equal({"E.NS8", "F.NSZ"}, Events.Select(Function(r) r(3)).OrderBy(Function(n) n).ToArray)
+                    Assert.All(Events, Sub(r) Assert.Equal({"1.0", "1.02"}, {r(4), r(8)}))
+                End Using
+            End If
         End Using
     End Sub
 
