@@ -123,6 +123,12 @@ Partial Public Class Form2
     End Sub
     Private Sub Form2_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
     End Sub
+    ''' <summary>
+    ''' Moving either frequency bar draws the FFT view again over the range they set.
+    ''' </summary>
+    Private Sub TrackBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBar1.Scroll, TrackBar2.Scroll
+        Call Draw_Event_Picker(Me.Name)
+    End Sub
     Public Structure Complexe
         Dim R As Double
         Dim I As Double

@@ -91,6 +91,12 @@ Public Class AnalyseTests
                                                    Assert.True(Shows(a.PBAnalyze, a.CheckBox2.Text & ": 0.5 in/s", 14))
                                                    Assert.True(Shows(a.PBAnalyze, a.CheckBox3.Text & ": 0.25 in/s", 26))
                                                End Sub)
+            ' Event > FFT: moving the high-frequency bar to 50 draws the spectra again up to 50 Hz.
+            Analyse(f, "W8.NS8", f.mnuFFT, Sub(a)
+                                               a.TrackBar2.Value = 50
+                                               GetType(TrackBar).GetMethod("OnScroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(a.TrackBar2, {EventArgs.Empty})
+                                               Assert.Equal(50.0, (TOPArrayL + UnderFREQL) * ESR / nw)
+                                           End Sub)
         End Using
     End Sub
 
