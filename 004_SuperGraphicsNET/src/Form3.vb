@@ -75,7 +75,7 @@ Partial Public Class Form3
     Private Sub Set_ConfigControls()
         lblVersion.Text = "SGx2 Version: " & System.Windows.Forms.Application.ProductVersion & vbCrLf & Space(Len("SGx2 Version: " & System.Windows.Forms.Application.ProductVersion) - Len(System.Windows.Forms.Application.ProductName)) & System.Windows.Forms.Application.ProductName
         ' Keeps the label's right edge flush with the tab page's right edge.
-        lblVersion.Left = TabPage2.Left + TabPage2.Width - lblVersion.Width
+        lblVersion.Left = TabPage2.Width - lblVersion.Width
 
         RadioButton4.Checked = IIf(DisplayU, True, False)
         RadioButton5.Checked = IIf(DisplayU, False, True)
