@@ -150,10 +150,10 @@ lablerror:
                         Yt = userfunc(xd(i), co, numco)
 
 
-                        ' Second difference of the model. Above 1e-9 the model is treated as
+                        ' Second difference of the model. Beyond ±1e-9 the model is treated as
                         ' nonlinear, and the flag is never set back to True.
                         dltest1 = tryit - Yt - (Yt - tryit2)
-                        If dltest1 > 0.000000001 Then lastonesmall = False
+                        If Abs(dltest1) > 0.000000001 Then lastonesmall = False
 
                     End If
 
@@ -221,11 +221,11 @@ lablerror:
             stdev = stdev + (yd(i) - userfunc(xd(i), co, numco)) ^ 2
         Next i
 
-        ' While marquardt is above 1, J1 still carries that factor, so this matrix is divided by
-        ' marquardt squared.
+        ' While marquardt is above 1, J1 still carries that factor, so this matrix is multiplied
+        ' by marquardt squared to undo it.
         For i = 0 To numco - 1
             For k = 0 To numco - 1
-                P(i, k) = JTJ(i, k)
+                P(i, k) = JTJ(i, k) * marquardt * marquardt
             Next k
         Next i
 
