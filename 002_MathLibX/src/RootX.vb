@@ -52,6 +52,7 @@ Public Class RootX
             Return m_xx
         End Get
         Set(ByVal Value As Double)
+            xxx = Value
             m_xx = Value
         End Set
     End Property
