@@ -95,6 +95,10 @@ Partial Public NotInheritable Class AboutBox1
         End If
     End Sub
 
+    Private Sub AboutBox1_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        TimerRed.Stop()
+    End Sub
+
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click, UPGButton.Click
         Me.Close()
     End Sub
