@@ -151,6 +151,7 @@ Module CNX_SynenorServe
 
                     icounter = 0
                     Dim iFilez As String = "You are running SGx2 v." & Application.ProductVersion & " / " & Application.ProductName & vbNewLine & vbNewLine & "Available SuperGraphics II upgrades:" & vbNewLine & vbNewLine
+                    Try
 
                     If InStr(1, Application.ProductName, "(") = 0 Then
                         CurrDate = BuildUniversalDate(Application.ProductName)
@@ -192,11 +193,16 @@ Module CNX_SynenorServe
                                 End If
                                 iFilez &= IIf(InStr(1, array_of_contents(iarray), BUT_YES) > 0, "BETA EXE", IIf(InStr(1, array_of_contents(iarray), "RLS") > 0, "RELEASED EXE", "N/A")) & " " & array_of_contents(iarray + 1) & UpDaterz & vbNewLine
 
-                                array_of_contents.CopyTo(MakeArray, icounter)
+                                If icounter + 1 < MakeArray.Length Then
+                                    Array.Copy(array_of_contents, iarray, MakeArray, icounter, 2)
+                                End If
                                 icounter = icounter + 2
                             Next
                         End If
                     Loop
+                    Finally
+                        ReadPDFFile.Close()
+                    End Try
 
                     ReadPDFFile.Close()
                     ReadPDFFile = Nothing
@@ -311,6 +317,8 @@ Module CNX_SynenorServe
                 If Not NewClient Is Nothing Then
                     If InStr(1, ri, ServerMessages.ACKConnect, CompareMethod.Text) Then
                         OK2GO = True
+                    Else
+                        OK2GO = False
                     End If
                 End If
             Else
@@ -376,6 +384,9 @@ Module CNX_SynenorServe
                             NewClient.ReceiveTimeout = 10000
                             Do
                                 FileSizeStride = NewStream.Read(ChunkGot, 0, ChunkGot.Length)
+                                If FileSizeStride = 0 Then
+                                    Throw New IOException("Connection closed before the file was complete.")
+                                End If
                                 FileSizeCounter = FileSizeCounter + FileSizeStride
                                 If FileSizeStride > 0 Then
                                     fs.Write(ChunkGot, 0, FileSizeStride)
@@ -401,6 +412,7 @@ Module CNX_SynenorServe
                         OK2GO = False
                     End If
                 Else
+                    OK2GO = False
                     MsgBox("UPGRADE ---> (RCV) Incorrect response from server----> " & vbNewLine & vbNewLine & ri & vbNewLine & vbNewLine & "File attempted----> " & FName, MsgBoxStyle.Critical, "Denied Request!")
                 End If
             Else
@@ -416,6 +428,7 @@ Module CNX_SynenorServe
                 Call Disconnect_From_Server()
             End If
         Catch ex As Exception
+            OK2GO = False
             MsgBox("UPGRADE ---> Receive_File_From_Server --> " & ex.Message)
         End Try
     End Function
