@@ -196,15 +196,15 @@ Module DataConversion
         I = LocPPV
         firstcycleok = False
 
-        Do Until Not (Math.Sign(WaveFilt(I)) = Math.Sign(WaveFilt(I + 1))) And Not (Ppv = 0) _
-            Or I >= CDec(EDD * ESR)
+        Do Until I >= CDec(EDD * ESR) _
+            OrElse (Not (Math.Sign(WaveFilt(I)) = Math.Sign(WaveFilt(I + 1))) And Not (Ppv = 0))
             I += 1
         Loop
 
         firstcycleok = True
         J = I
-        Do Until Not (Math.Sign(WaveFilt(J)) = Math.Sign(WaveFilt(J + 1))) And J < LocPPV _
-            Or J = 1
+        Do Until J = 1 _
+            OrElse (J < LocPPV AndAlso Not (Math.Sign(WaveFilt(J)) = Math.Sign(WaveFilt(J + 1))))
             J -= 1 : Wave_Frq += 1
         Loop
 
@@ -228,15 +228,15 @@ Module DataConversion
         I = LocPPV
         firstcycleok = False
 
-        Do Until Not (Math.Sign(WaveFilt(I)) = Math.Sign(WaveFilt(I + 1))) And Not (Ppv = 0) _
-            Or I >= CDec(EDD * ESR)
+        Do Until I >= CDec(EDD * ESR) _
+            OrElse (Not (Math.Sign(WaveFilt(I)) = Math.Sign(WaveFilt(I + 1))) And Not (Ppv = 0))
             I += 1
         Loop
 
         firstcycleok = True
         J = I
-        Do Until Not (Math.Sign(WaveFilt(J)) = Math.Sign(WaveFilt(J + 1))) And J < LocPPV _
-            Or J = 1
+        Do Until J = 1 _
+            OrElse (J < LocPPV AndAlso Not (Math.Sign(WaveFilt(J)) = Math.Sign(WaveFilt(J + 1))))
             J -= 1 : Cycles += 1
         Loop
 
@@ -485,7 +485,7 @@ Module DataConversion
                 Dim sDate As String = DateTime.Now.ToString("ddd, dd MMM yyyy HH:mm:ss zzz", dtFmt)
                 sDate = sDate.Remove(sDate.Length - 3, 1)
                 Dim sReceived As String = String.Format("from {0} ([127.0.0.1]) by {0} ([127.0.0.1]) with SMTPSVC;" & vbCrLf & vbTab & " {1}", oServer.HeloDomain, sDate)
-                oMail.Headers.Insert(0, New HeaderItem("Received", sReceived))
+                If I = 1 Then oMail.Headers.Insert(0, New HeaderItem("Received", sReceived))
                 If I = 2 Then oServer.Port = 587
             Else
                 oServer.User = UName
