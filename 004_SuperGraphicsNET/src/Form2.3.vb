@@ -191,6 +191,7 @@ Partial Public Class Form2
             np = New Pen(Color.Blue, 10)
             np.EndCap = Drawing2D.LineCap.ArrowAnchor
             If P1Swap Then e.Graphics.DrawLine(np, 50, 10, 1, 10) Else e.Graphics.DrawLine(np, 50, 10, 20, 10)
+            np.Dispose()
         End If
     End Sub
 
@@ -200,6 +201,7 @@ Partial Public Class Form2
             np = New Pen(Color.Blue, 10)
             np.EndCap = Drawing2D.LineCap.ArrowAnchor
             If P2Swap Then e.Graphics.DrawLine(np, 1, 10, 50, 10) Else e.Graphics.DrawLine(np, 1, 10, 30, 10)
+            np.Dispose()
         End If
     End Sub
 
@@ -300,6 +302,7 @@ Partial Public Class Form2
             ' Each confirmed header adds one line.
             FS = New FileStream(System.IO.Path.GetPathRoot(Application.StartupPath) & "SUPERGRAPHICS2020\SGx2_Headers.txt", FileMode.Append, FileAccess.Write)
             STW = New StreamWriter(FS)
+            Try
 
             inpString = ""
             ' Fields are joined by "[[", so text containing "[[" shifts the fields that follow
@@ -313,7 +316,9 @@ Partial Public Class Form2
             inpString &= "[[" & If(IsDBNull(txtDistBL.Text) Or txtDistBL.Text = "", "0", CStr(CInt(Val(txtDistBL.Text)))) '(4)Distance to Baseline
             inpString &= "[[" & If(IsDBNull(txtMCharge) Or txtMCharge.Text = "", "0", CStr(CInt(Val(txtMCharge.Text))))                '(5)Main Charge
             STW.Write(inpString + vbNewLine)
+            Finally
             STW.Close()
+            End Try
 
             MsgBox("Done.", MsgBoxStyle.OkOnly, "Header Added")
         End If
