@@ -92,6 +92,10 @@ Partial Public Class Form3
                     NewLine = NewLine & DataGridView1.Item(0, X).EditedFormattedValue & "," & Val(DataGridView1.Item(1, X).EditedFormattedValue) / DUConv & "/"
                 End If
             Next
+            If Not SaveOK Then
+                MsgBox(langRM.GetString("EN1214"))
+                Exit Sub
+            End If
             If LineToEdit = "" Then
                 X = 0
                 Do
@@ -172,6 +176,7 @@ Partial Public Class Form3
                     AddBk.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
                     MsgBox("Done.")
                 Else
+                    reader.Close()
                     MsgBox("Cancelled.")
                 End If
             Catch ex As Exception
@@ -222,7 +227,7 @@ Partial Public Class Form3
                     Dim sw As New StreamWriter(newFileStream)
                     Dim Newline As String = ""
                     While (reader.Read())
-                        Line(0) = reader.Item("HCompany") : Line(1) = reader.Item("HLocation") : Line(2) = reader.Item("HOperator") : Line(3) = reader.Item("HNotes") : Line(4) = reader.Item("HDistBL") : Line(5) = reader.Item("HMCharge")
+                        Line(0) = reader.Item("HCompany") : Line(1) = reader.Item("HLocation") : Line(2) = reader.Item("HOperator") : Line(3) = reader.Item("HNotes") : Line(4) = reader.Item("HDistBL") : Line(5) = reader.Item("HMCharge") : Line(6) = reader.Item("HCode")
                         ' Each record is one line with fields joined by "[[". A null field is
                         ' written as its position (0 to 4), or as "0" for HMCharge.
                         Newline = IIf(IsDBNull(Line(0)), 0, Line(0))
@@ -240,6 +245,7 @@ Partial Public Class Form3
                 Else
                     MsgBox("Cancelled.")
                 End If
+                reader.Close()
             Catch ex As Exception
                 MsgBox("Had a problem reading the Addressbook Table.", , "File unusable")
             End Try
