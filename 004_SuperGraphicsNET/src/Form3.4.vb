@@ -384,10 +384,11 @@ Partial Public Class Form3
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
 
         'Calculate the distance between two locations using lat, long
-        Dim OriginLat As Single = InputBox("DD ORIGIN Lat")
-        Dim OriginLong As Single = InputBox("DD ORIGIN Long")
-        Dim DestLat As Single = InputBox("DD DESTINATION Lat")
-        Dim DestLong As Single = InputBox("DD DESTINATION Long")
+        Dim OriginLat, OriginLong, DestLat, DestLong As Single
+        If Not Single.TryParse(InputBox("DD ORIGIN Lat"), OriginLat) Then Exit Sub
+        If Not Single.TryParse(InputBox("DD ORIGIN Long"), OriginLong) Then Exit Sub
+        If Not Single.TryParse(InputBox("DD DESTINATION Lat"), DestLat) Then Exit Sub
+        If Not Single.TryParse(InputBox("DD DESTINATION Long"), DestLong) Then Exit Sub
         Dim GPSDistance As Single = GPS_Distance(OriginLat, OriginLong, DestLat, DestLong)
         ' Miles to feet: 2.5 miles × 5280 = 13,200 feet.
         MsgBox(Format(GPSDistance, "##,###.#####") & " miles" & vbCrLf & vbCrLf & Format(GPSDistance * 5280, "#,###,###") & " feet")
