@@ -95,6 +95,7 @@ Public Class Form4
         Dim Dump_Pen_T As New Pen(Color.Red)
         Dim Dump_Pen_V As New Pen(Color.ForestGreen)
         Dim Dump_Pen_A As New Pen(Color.Purple)
+        Dim Black_Pen As New Pen(Color.Black)
 
         sbrush_R = New SolidBrush(Color.Blue)
         sbrush_T = New SolidBrush(Color.Red)
@@ -147,6 +148,7 @@ Public Class Form4
         Dim BarEvent As Integer
         Dim SummaryEvent As Integer
         Dim AverageCount As Integer
+        Dim AlarmBaselineSet As Boolean
         AlarmDisplay = False
 
         ' With PBPreview at 1424 x 746, Display_Start_Ht is 134.28, Display_Report_Start is 107,
@@ -162,17 +164,17 @@ Public Class Form4
         ' ***** Preset Combo Scale Boxes
         cbo1_Ignore = True
         ' Empty text falls back to the first item in each scale list.
-        ComboBox1.Text = IIf(ComboBox1.Text = "", 10.24, Val(ComboBox1.Text))
+        ComboBox1.Text = CDbl(IIf(ComboBox1.Text = "", 10.24, Val(ComboBox1.Text))).ToString(System.Globalization.CultureInfo.InvariantCulture)
         cbo1_Ignore = False
         cbo2_Ignore = True
-        ComboBox2.Text = IIf(ComboBox2.Text = "", 5.12, Val(ComboBox2.Text))
+        ComboBox2.Text = CDbl(IIf(ComboBox2.Text = "", 5.12, Val(ComboBox2.Text))).ToString(System.Globalization.CultureInfo.InvariantCulture)
         cbo2_Ignore = False
         cbo3_Ignore = True
         ComboBox3.Text = IIf(ComboBox3.Text = "", _Dump_ReportFile, ComboBox3.Text)
         cbo3_Ignore = False
         ' The text must parse as Single, as every list item does.
-        LiveBarScale = CType(ComboBox1.Text, Single)
-        LiveAirScale = CType(ComboBox2.Text, Single)
+        LiveBarScale = CSng(Val(ComboBox1.Text))
+        LiveAirScale = CSng(Val(ComboBox2.Text))
 
         ' Preset LiveBar and ListBox with counted for potential Progress bar.
         Live_ReadCounter = 0
@@ -182,6 +184,7 @@ Public Class Form4
             TestReading = MyParser.ReadLine
             Live_ReadCounter += 1
         Loop While MyParser.EndOfData <> True
+        MyParser.Close()
         ProgressBar1.Maximum = Live_ReadCounter
         BL_ArrayCounter = 0
         Live_ReadCounter = 0
@@ -215,11 +218,12 @@ Public Class Form4
                 If CommaParse(0) = "BLM" Then ' Test if bar or audible line
                     ' Every BLM line gets a fresh bitmap and redraws all bars so far, so drawing
                     ' cost grows with the square of the line count.
+                    graph.Dispose()
                     graph = GGO() ' Using "clean" Sub + Conditioner
                     TempTime_Now = CType(CommaParse(19), Date)
 
-                    ' The start time is set only if the very first line is a BLM line.
-                    If BL_ArrayCounter = 1 Then ' Test if first time reading.
+                    ' The start time is taken from the first BLM line.
+                    If Temptime_Start = Nothing Then ' Test if first time reading.
                         Temptime_Start = TempTime_Now
                     End If
 
@@ -322,10 +326,11 @@ Public Class Form4
                     BarEvent = CType(CommaParse(3), Integer)
                     SummaryEvent = CType(CommaParse(4), Integer)
 
-                    ' The first line's summary event number is the baseline for spotting new
+                    ' The first BLM line's summary event number is the baseline for spotting new
                     ' triggers.
-                    If Live_ReadCounter = 1 Then
+                    If Not AlarmBaselineSet Then
                         AlarmReading = SummaryEvent
+                        AlarmBaselineSet = True
                     End If
 
                     ' Only the line where the summary event number rises is marked. Rep_array is
@@ -341,7 +346,7 @@ Public Class Form4
                     ' Draw Series of Horizantal lines
 
                     For Line_Num As Integer = 1 To 5
-                        graph.DrawLine(New Pen(Color.Black), New Point(0, CInt(Display_Start_Ht + (yStart * (Line_Num - 1)))), New Point(CInt(Display_Scale), CInt(Display_Start_Ht + (yStart * (Line_Num - 1)))))
+                        graph.DrawLine(Black_Pen, New Point(0, CInt(Display_Start_Ht + (yStart * (Line_Num - 1)))), New Point(CInt(Display_Scale), CInt(Display_Start_Ht + (yStart * (Line_Num - 1)))))
                     Next
 
                     ' ****************************************************dbg conversions ****************************************
@@ -408,7 +413,7 @@ Public Class Form4
                         If Rep_array(CType(Avg_Deteremine, Integer)) > 0 Then
                             ' A 360-degree sweep draws a full 5 px circle on the band's baseline,
                             ' because z is always 0.
-                            graph.DrawPie(New Pen(Color.Black), TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
+                            graph.DrawPie(Black_Pen, TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
                         End If
 
                         graph.FillRectangle(sbrush_R, Read_X, yStart_Display + (yStart * AverageCount) - (yStart_Display + (yStart * AverageCount) - (yStart_Display + (yStart * AverageCount) - tempy)), Bar_Width, yStart_Display + (yStart * AverageCount) - (yStart_Display + (yStart * AverageCount) - tempy))
@@ -418,7 +423,7 @@ Public Class Form4
                         tempy = CInt(T_array(CType(Avg_Deteremine, Integer)) / LiveBarScale * yStart)
 
                         If Rep_array(CType(Avg_Deteremine, Integer)) > 0 Then
-                            graph.DrawPie(New Pen(Color.Black), TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
+                            graph.DrawPie(Black_Pen, TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
                         End If
 
                         If tempy < 2 Then
@@ -430,7 +435,7 @@ Public Class Form4
                         tempy = CInt(V_array(CType(Avg_Deteremine, Integer)) / LiveBarScale * yStart)
 
                         If Rep_array(CType(Avg_Deteremine, Integer)) > 0 Then
-                            graph.DrawPie(New Pen(Color.Black), TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
+                            graph.DrawPie(Black_Pen, TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
                         End If
 
                         If tempy < 2 Then
@@ -443,7 +448,7 @@ Public Class Form4
                         tempy = CInt(A_array(CType(Avg_Deteremine, Integer)) / LiveAirScale * yStart)
 
                         If Rep_array(CType(Avg_Deteremine, Integer)) > 0 Then
-                            graph.DrawPie(New Pen(Color.Black), TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
+                            graph.DrawPie(Black_Pen, TempDisplayMath, yStart_Display + (yStart * AverageCount) - z, 5, 5, 360, 360)
                         End If
 
                         If tempy < 2 Then
@@ -464,6 +469,7 @@ Public Class Form4
                 Live_ReadCounter -= 1
             End Try
         Loop While MyParser.EndOfData <> True
+        MyParser.Close()
 
         ' ****************************Around the edge Display ***************************
         ComboBox1.Top = CInt(Display_Graph_Height * 0.87)
@@ -491,9 +497,9 @@ Public Class Form4
         ' Used to lable each bar in the preview. 
         If BL_ArrayCounter > 0 Then
             graph.DrawString("R", fnt, sbrush_R, 0, Display_Start_Ht + (yStart * 0))
-            graph.DrawString("T", fnt, sbrush_R, 0, Display_Start_Ht + (yStart * 1))
-            graph.DrawString("V", fnt, sbrush_R, 0, Display_Start_Ht + (yStart * 2))
-            graph.DrawString("A", fnt, sbrush_R, 0, Display_Start_Ht + (yStart * 3))
+            graph.DrawString("T", fnt, sbrush_T, 0, Display_Start_Ht + (yStart * 1))
+            graph.DrawString("V", fnt, sbrush_V, 0, Display_Start_Ht + (yStart * 2))
+            graph.DrawString("A", fnt, sbrush_A, 0, Display_Start_Ht + (yStart * 3))
 
             ' The end time is the time of the last BLM line that was read.
             Temptime_End = TempTime_Now
@@ -525,6 +531,8 @@ Public Class Form4
                 graph.DrawString(" / Bars Dropped = " & Drop_Read, fnt, sbrush_T, New RectangleF(MS.Width, CSng(Display_Graph_Height * 0.93), 200, 18), New StringFormat)
             End If
         End If
+        graph.Dispose()
+        Black_Pen.Dispose()
         ProgressBar1.Visible = False
         PBPreview.Visible = True
 
@@ -538,7 +546,9 @@ Public Class Form4
     Public Function GGO() As System.Drawing.Graphics
         Dim winbitmap As New System.Drawing.Bitmap(PBPreview.Width, PBPreview.Height)
         Dim wingraph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(winbitmap)
+        Dim oldImage As System.Drawing.Image = PBPreview.Image
         PBPreview.Image = winbitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         wingraph.Clear(PBPreview.BackColor)
         GGO = wingraph
     End Function
@@ -612,6 +622,7 @@ Public Class Form4
                         ReadCount = ReadCount + 1
                     End If
                 Loop Until MyParser.EndOfData = True
+                MyParser.Close()
                 ComboBox3.Items.Add(sInfo.Name & " - " & CType(ReadCount, String) & " bars") ' Add file info to list for user to view.
 
             End If
