@@ -40,7 +40,7 @@ Class ListViewComparer
             ' order.
             If (IsNumeric(string_x)) And (IsNumeric(string_y)) Then
                 ' This is a number.
-                Return (Val(string_x).CompareTo(Val(string_y)))
+                Return (CDbl(string_x).CompareTo(CDbl(string_y)))
             Else
                 ' See if this is a date.
                 If (IsDate(string_x)) And (IsDate(string_y)) Then
@@ -55,7 +55,7 @@ Class ListViewComparer
             ' Return the inverse of the comparison.
             If (IsNumeric(string_x)) And (IsNumeric(string_y)) Then
                 ' This is a number.
-                Return (Val(string_y).CompareTo(Val(string_x)))
+                Return (CDbl(string_y).CompareTo(CDbl(string_x)))
             Else
                 ' See if this is a date.
                 If (IsDate(string_x)) And (IsDate(string_y)) Then
