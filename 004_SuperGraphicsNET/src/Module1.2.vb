@@ -266,15 +266,15 @@ If_True_Then_GoodEvent:
             EAmb = EAmb * (EAST / ((2 ^ GraphBits) / 2)) 'back in psi now
             EAPPV = EAmb * 0.014507772020725387 * DSConv 'now apply psi to mm or in conversion
 
-            ' When the air reading is zero, this whole block is skipped. The geophone peaks,
-            ' NSMode, PKVS, SH and ASH are then not assigned by this call, and the frequency and
-            ' trigger code below branches on whatever NSMode already holds.
+            ' When the air reading is zero, only the level calculation is skipped and EdB is 0.
+            ' The geophone peaks, NSMode, PKVS, SH and ASH are still assigned below.
             If EAPPV = 0 Then
                 EdB = 0
             Else
                 ' Level is 20 · log10(EAmb / 0.0000002). The zero check above keeps Log10 away
                 ' from zero.
                 EdB = Format(Log10(EAmb / 0.0000002F) * 20, "###.0")
+            End If
 
                 ' A peak is counts / half-scale × (ESST / SAMP / 100), scaled by DUConv for
                 ' velocity. For example, 1024 counts at 12 bits with ESST 1024 and SAMP 2 gives
@@ -531,7 +531,6 @@ If_True_Then_GoodEvent:
                 TWayt = EAmb / (EAST / ((2 ^ GraphBits) / 2))
                 SHTop = ((2 ^ GraphBits) / 2)
                 ASH = SHTop / ASHGraphs
-            End If
 
             ' display the other frequencies at closure if they exist
             EAHz = Format((Convert.ToUInt16(FromNSB(StartHere + 486)) * 256 + Convert.ToUInt16(FromNSB(StartHere + 487))) / 10, "0.0#")
@@ -666,8 +665,8 @@ Get7100Data_Error_16:
 Get7100Data_Error_17:
 Get7100Data_Error_18:
 
+            OK2GO = True
             If Not SumOnly Then
-                OK2GO = True
                 If NSType = "NS7" Then
                     If NSMode = "0A" Or NSMode = "0D" Then Set_7100_Wave_Data(StartHere + 696)
                     If NSMode = "0B" Then Set_7100_Bar_Data(StartHere + 696)
@@ -686,10 +685,11 @@ Get7100Data_Error_18:
 
         Catch ex As Exception
             MsgBox(langRM.GetString("EN1313") & vbCrLf & vbCrLf & FileToUse & vbCrLf & vbCrLf & ex.Message, vbExclamation + vbOKOnly, langRM.GetString("EN1260"))
+            OK2GO = False
         End Try
 
-        ' The result is OK2GO. In SumOnly calls, and when an exception is caught, it is not set
-        ' here, so the caller gets whatever value it held before.
+        ' The result is OK2GO, which is set above on every path that reaches here, including
+        ' SumOnly calls and caught exceptions.
         Get7100Data = OK2GO
         Exit Function
 
