@@ -11,6 +11,7 @@ Partial Module Module1
         Dim iCnt As Integer
         Dim FileName As String
         Dim FLength As Integer
+        Dim fs As FileStream = Nothing
         Try
             If Got8100USB = True Then
                 FileName = FileToUse
@@ -20,7 +21,7 @@ Partial Module Module1
             FLength = FileLen(FileName)
             ' ReDim with the length allocates one byte more than the file holds.
             ReDim FromNSB(FLength)
-            Dim fs As New FileStream(FileName, FileMode.Open)
+            fs = New FileStream(FileName, FileMode.Open)
             Dim BytesToRead As Integer = FLength
             fs.Read(FromNSB, 0, BytesToRead)
 
@@ -106,12 +107,15 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox("Waveform Event file error: " & vbCrLf & ex.Message)
             Return False
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Function
     '======================================================================================================================
     Private Function Set_7100_Bar_Data(ByVal edspoint)
         Dim TestPoint, CheckVal, BarDataCnt, iSampDL As Integer
         Dim [loop] As Integer
+        Dim fs As FileStream = Nothing
         Try
             Dim FileName As String
             If Got8100USB = True Then
@@ -123,15 +127,15 @@ Partial Module Module1
             ReDim FromNSB(FLength)
             Dim FLenX As Integer = FileLen(FileName)
             ReDim FromNSB(FLenX)
-            Dim fs As New FileStream(FileName, FileMode.Open, FileAccess.Read)
+            fs = New FileStream(FileName, FileMode.Open, FileAccess.Read)
             fs.Read(FromNSB, 0, FLenX)
             Dim BarHead As Byte() = {&HEE, &HCC, &HCC, &HEE}
             ' The first header is skipped, and decoding starts from the second one.
             edspoint = Find_Starting_Point(BarHead, 4, 0)
-            If edspoint = 0 Then Return False
+            If Not OK2GO Then Return False
             edspoint = edspoint + 1
             edspoint = Find_Starting_Point(BarHead, 4, edspoint)
-            If edspoint = 0 Then Return False
+            If Not OK2GO Then Return False
             ReDim WaveA(920000)
             ReDim WaveL(920000)
             ReDim WaveV(920000)
@@ -204,6 +208,8 @@ Partial Module Module1
         Catch ex As Exception
             MsgBox("BarGraph Event file error: " & vbCrLf & ex.Message)
             Return False
+        Finally
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Function
     ''==========================================================================================================================
@@ -359,6 +365,7 @@ Partial Module Module1
         ' This Static buffer keeps its contents between calls. Only the first 2*nw entries are
         ' rewritten and read.
         Static data(1840000) As Double
+        If UBound(data) < 2 * nw - 1 Then ReDim data(2 * nw)
         ReDim dataXp(2 * nw)
         ReDim dataYp(2 * nw)
 
