@@ -171,6 +171,7 @@ Partial Module Module1
         Dim BA As String
         Dim s As String
         Dim temp As String
+        Dim tempNSType As String
 
         ' This assignment replaces any earlier report text instead of appending to it.
         Form1.txtMiscReports.Text = "** " + langRM.GetString("EN1229") + " **" + vbCrLf + vbCrLf
@@ -182,8 +183,9 @@ Partial Module Module1
         Form1.txtMiscReports.Text = Form1.txtMiscReports.Text + "-----------------------------------------------------------------------------------" + vbCrLf
 
         ' The loop loads each listed file into the shared event globals, so the current file name
-        ' is saved here and restored after the loop.
+        ' and type are saved here and restored after the loop.
         temp = FileToUse
+        tempNSType = NSType
 
         For i As Object = 0 To NSModes.count - 1 Step 1
 
@@ -311,6 +313,7 @@ Partial Module Module1
         ' The current file is reloaded so that the event globals again hold its data after the
         ' report.
         FileToUse = temp
+        NSType = tempNSType
         If NSType = "NS5" Then
             NS5400.Get5400Data(False)
         Else
