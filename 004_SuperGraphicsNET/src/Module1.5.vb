@@ -40,17 +40,17 @@ Partial Module Module1
             ' NSModes supplies only the count; NSNames needs at least as many entries.
             For j As Object = 0 To NSModes.count - 1
                 FileToUse = NSNames(j)
-                ' The comparison is case-sensitive. An extension matching none of these leaves
+                ' The comparison ignores case. An extension matching none of these leaves
                 ' NSType as the previous file set it.
-                If Path.GetExtension(FileToUse) = ".NSZ" Then NSType = "NS7"
-                If Path.GetExtension(FileToUse) = ".NS8" Then NSType = "NS8"
-                If Path.GetExtension(FileToUse) = ".NSB" Then NSType = "NS5"
+                If UCase(Path.GetExtension(FileToUse)) = ".NSZ" Then NSType = "NS7"
+                If UCase(Path.GetExtension(FileToUse)) = ".NS8" Then NSType = "NS8"
+                If UCase(Path.GetExtension(FileToUse)) = ".NSB" Then NSType = "NS5"
                 If NSType <> "NS5" Then Get7100Data(True) Else Get5400Data(True)
                 SumFile()
             Next
             ' A blank line and a closing text line follow the last event row.
-            Write(1, "")
-            Write(1, langRM.GetString("EN1438"))
+            WriteLine(1)
+            WriteLine(1, langRM.GetString("EN1438"))
             FileClose(1)
         End If
         Return BSReturn
@@ -126,6 +126,7 @@ Partial Module Module1
             ' The progress bar advances for every file, exported or not, so its Maximum must allow
             ' one step per file or the increment throws.
             If OK2GO Then
+                WaveReturn = ""
                 Select Case SbA(0)
                     Case "W"
                         WaveReturn = ExportWaveDetail(CSVExportName)
