@@ -28,6 +28,7 @@ Partial Module Module1
         If writeheader = True Then
             ' File number 1 is used throughout. It is closed only at the Over label.
             FileOpen(1, CSVExportName, OpenMode.Output)
+            Try
             WriteLine(1, ECompany)
             WriteLine(1, ELocation)
             WriteLine(1, EOperator)
@@ -300,6 +301,10 @@ Partial Module Module1
                     EventStart = DateAdd("s", EBarBI, EventStart)
                 Next
             End If
+            Catch
+                FileClose(1)
+                Throw
+            End Try
 
         End If
 ' Reached by the normal path and also when no further marker is found.
