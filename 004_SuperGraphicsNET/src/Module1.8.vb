@@ -98,17 +98,19 @@ Partial Module Module1
                     Dim intstart As Integer
                     Dim intend As Integer
                     Dim ReplaceNumber As Integer
-                    ' InStr is 1-based, so Substring(0, intstart) keeps the "(" itself.
-                    intstart = InStr(ToReturn, "(")
-                    intend = InStr(ToReturn, ")")
+                    ' InStrRev is 1-based, so Substring(0, intstart) keeps the "(" itself.
+                    intstart = InStrRev(ToReturn, "(")
+                    intend = InStrRev(ToReturn, ")")
                     ReplaceNumber = CType(Mid(ToReturn, intstart + 1, intend - intstart - 1), Single) + 1
                     ToReturn = ToReturn.Substring(0, intstart) & ReplaceNumber & ToReturn.Substring(ToReturn.IndexOf(NameExt) - 1)
                 End If
             End While
         Catch ex As Exception
-            ' On any exception the name is prefixed with a ddMMMyyyyHHmmss_ stamp instead of
-            ' numbered.
-            ToReturn = Date.Now.ToString("ddMMMyyyyHHmmss_") & ToReturn 'add date & time if anything funny happens (try exception...)
+            ' On any exception an existing file's name is prefixed with a ddMMMyyyyHHmmss_ stamp
+            ' instead of numbered.
+            If System.IO.File.Exists(ToReturn) Then
+                ToReturn = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(ToReturn), Date.Now.ToString("ddMMMyyyyHHmmss_") & System.IO.Path.GetFileName(ToReturn)) 'add date & time if anything funny happens (try exception...)
+            End If
         End Try
         Return ToReturn
     End Function
