@@ -31,6 +31,7 @@ Module NS5400
         ReDim NS5400Summary(BytesToRead)
         ReDim NS5400In(15000)
         datIS.Read(NS5400Summary, 1, BytesToRead)
+        datIR.Close()
 
         ' Copies at most indices 0 to 15000. Positions past the end of the file are padded with
         ' spaces (32), so a short file decodes as blank text.
@@ -141,9 +142,9 @@ Module NS5400
             CurPt += 1
             Dim SearchArray As Byte() = {255}
             StartP = Find_Starting_Point(SearchArray, 1, CurPt)
-            If StartP = 0 Or StartP > (BytesTogo - 5) Then
+            If StartP = 0 Or StartP > (BytesTogo - 5) OrElse StartP > UBound(NS5400Summary) OrElse NS5400Summary(StartP) <> 255 Then
                 E1 = BytesTogo - 5 - CurPt + 1
-                For P1 = CurPt + 1 To CurPt + E1 - 1
+                For P1 = CurPt To CurPt + E1 - 1
                     Put_NS5400_Out(GB, NS5400In(P1))
                 Next
                 NumSamp += E1
@@ -315,13 +316,14 @@ Module NS5400
             EGraph = Mid(RFich, 402, 17)
             ' When EGraph contains "NCSC", the airblast field sits three characters later.
             If InStr(1, EGraph, "NCSC") = 0 Then
-                EAPPV = CDec(Mid(RFich, 439, 7))
+                ETmp = Mid(RFich, 439, 7)
             Else
-                EAPPV = CDec(Mid(RFich, 442, 7))
+                ETmp = Mid(RFich, 442, 7)
             End If
-            If Not IsNumeric(EAPPV) Then
-                EAPPV = "0"
+            If Not IsNumeric(ETmp) Then
+                ETmp = "0"
             End If
+            EAPPV = CDec(ETmp)
             EAmb = Format(Convert.ToDouble(EAPPV) / (0.014507772020725387 * DSConv), "0.####")
 
             TDiff = Mid(RFich, 340, 2)
@@ -398,6 +400,7 @@ Module NS5400
             If Convert.ToDouble(EAPPV) <= 0.001152 Then ASH = 32
 
 
+            EDD = CSng(Val(Trim(Mid(RFich, 55, 2))))
             If EDD = 10 Then ESR = 512  'Convert run time to memory size
             If EDD = 15 Then ESR = 256
             If EDD <> 10 And EDD <> 15 Then ESR = 1024
@@ -408,7 +411,6 @@ Module NS5400
             Catch
                 ELC = New Date(2000, 1, 1)
             End Try
-            EDD = CSng(Val(Trim(Mid(RFich, 55, 2))))
             NumSAMP = EDD * ESR 'Number of samples
             NumPBSamp = 0
             EST = Val(Mid(RFich, 44, 5))
@@ -571,19 +573,19 @@ Module NS5400
         Select Case SelectValue
             Case "JAN"
                 Return 1
-            Case "FEB"
+            Case "FEB", "FEV"
                 Return 2
             Case "MAR"
                 Return 3
-            Case "APR"
+            Case "APR", "AVR"
                 Return 4
-            Case "MAY"
+            Case "MAY", "MAI"
                 Return 5
             Case "JUN"
                 Return 6
             Case "JUL"
                 Return 7
-            Case "AUG"
+            Case "AUG", "AOU"
                 Return 8
             Case "SEP"
                 Return 9
