@@ -59,7 +59,7 @@ Partial Public Class PrintFunctions
             g.Graphics.DrawLine(B2, CSng(PW * 0.51), CSng(PH * 0.32), CSng(PW * 0.51), CSng((PH * 0.98) + Tmargin))
 
             'Verticles for Title Block.
-            g.Graphics.DrawLine(B1, CSng(PW * 0.49 + Lmargin) / 2, CSng(PH * 0.3), CSng(PW * 0.49 + Lmargin) / 2, CSng(PH + Tmargin))
+            g.Graphics.DrawLine(B1, CSng(((PW * 0.49) / 2) + Lmargin), CSng(PH * 0.3), CSng(((PW * 0.49) / 2) + Lmargin), CSng(PH + Tmargin))
 
             g.Graphics.DrawLine(B1, CSng(PW - ((PW * 0.51) / 2) + Lmargin), CSng(PH * 0.3), CSng(PW - ((PW * 0.51) / 2) + Lmargin), CSng(PH + Tmargin))
 
