@@ -42,14 +42,15 @@ Partial Public Class PrintFunctions
         PH1 = PH1 + (g.Graphics.MeasureString(langRM.GetString("EN1053"), ElevFont).Height * 0.85)
         ' A note longer than 50 characters gets a space after character 50, so the rectangle wrap
         ' can break an unbroken string. For example, 60 characters become 50 + " " + 10.
-        If ENotes.Length > 50 Then
-            ENotes = Left(ENotes, 50) + " " + Right(ENotes, ENotes.Length - 50)
+        Dim PrintNotes As String = ENotes
+        If PrintNotes.Length > 50 Then
+            PrintNotes = Left(PrintNotes, 50) + " " + Right(PrintNotes, PrintNotes.Length - 50)
         End If
 
         strFormat.Alignment = StringAlignment.Near
         R1 = New Rectangle(Lmargin + (PW * 0.01), (PH * 0.01) + s, PW * 0.7, PH * 0.14)
         ' Notes over 23 characters switch to the smaller font to fit the fixed rectangle.
-        g.Graphics.DrawString("" + langRM.GetString("EN1139") + ": " + ENotes, IIf(ENotes.Length > 23, EightFont, TwelBoldFont), Brushes.Black, R1, strFormat)
+        g.Graphics.DrawString("" + langRM.GetString("EN1139") + ": " + PrintNotes, IIf(PrintNotes.Length > 23, EightFont, TwelBoldFont), Brushes.Black, R1, strFormat)
 
         If NSMode = "0A" Or NSMode = "0D" Then
             ' The record time shown excludes the pretrigger. EDD 5, NumPBSamp 512 and ESR 1024
