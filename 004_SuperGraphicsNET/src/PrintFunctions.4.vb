@@ -38,7 +38,7 @@ Partial Public Class PrintFunctions
                     Case 1
                         Dim WPL As Single = WaveL(CInt(TM))
                         Dim WAL As Single = SH
-                        HPVL = CInt(WPL)
+                        HPVL = CInt(System.Math.Abs(WPL))
                         ' Strict > keeps the earliest sample when several share the peak
                         ' magnitude.
                         If System.Math.Abs(WPL) > PKLL Then
