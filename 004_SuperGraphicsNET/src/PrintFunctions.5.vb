@@ -81,6 +81,7 @@ NextPairSeries:
                     ' and returns the default.
                     count += 1 : linename = standardname & "-Line" & count : L = GetSetting("SuperGraphics2020", "BOMStandards", linename, "[0,0/0,0/0,0]")
                     If L <> "[0,0/0,0/0,0]" Then
+                        If allBOMLineCoords.Count > 0 Then allBOMLineCoords.Add(Nothing) : allBOMLineCoords.Add(Nothing)
                         Dim NextchunkStart As Integer = L.IndexOf("[")
                         Do While L.IndexOf("/", NextchunkStart + 1) <> -1
                             ' Each pass takes the text after the last "[" or "/" up to the
@@ -98,10 +99,10 @@ NextPairSeries:
                 count = 0
 again2:
                 ' count moves by 2, so each segment joins point count to point count+1 and
-                ' consecutive points form one polyline, also across lines and standards, since
-                ' all coordinates share one list. With 6 entries, count 0 and 2 are drawn and
+                ' consecutive points form one polyline; a pair of Nothing entries between lines
+                ' keeps lines and standards apart. With 6 entries, count 0 and 2 are drawn and
                 ' count 4 stops.
-                If count <= allBOMLineCoords.Count - 3 Then 'allows final potential maximum count to coincide with the end of a set of 4 numbers in data
+                If count <= allBOMLineCoords.Count - 3 AndAlso allBOMLineCoords(count) IsNot Nothing AndAlso allBOMLineCoords(count + 2) IsNot Nothing Then 'allows final potential maximum count to coincide with the end of a set of 4 numbers in data
                     x1 = allBOMLineCoords(count) : y1 = allBOMLineCoords(count + 1) : x2 = allBOMLineCoords(count + 2) : y2 = allBOMLineCoords(count + 3)
                     If LandOrPort Then
                         ' Segments whose x decreases are not drawn.
