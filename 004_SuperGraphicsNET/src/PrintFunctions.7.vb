@@ -44,7 +44,7 @@ Partial Public Class PrintFunctions
                     Case 1 ' longitudinal 
                         y = WaveL(SampleNum) : SS1 = SH
                         HPVL = y
-                        If Math.Abs(y) > PKLL Then PKLL = Math.Abs(y) : PKL = SampleNum : PKPL = Y0 / 2 + y / GraphBits * Y0 * SS1
+                        If Math.Abs(y) > PKLL Then PKLL = Math.Abs(y) : PKL = SampleNum : PKPL = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         ' Zero sits at mid-band. A full-scale sample moves Y0 * SS1 from it, and
                         ' the bands start at 0.55, 0.65, 0.75 and 0.85 of PH.
                         y = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
@@ -53,20 +53,20 @@ Partial Public Class PrintFunctions
                     Case 2 ' transverse
                         y = WaveT(SampleNum) : SS1 = SH
                         HPVT = Math.Abs(y)
-                        If Math.Abs(y) > PKTT Then PKTT = Math.Abs(y) : PKT = SampleNum : PKPT = Y0 / 2 + y / GraphBits * Y0 * SS1
+                        If Math.Abs(y) > PKTT Then PKTT = Math.Abs(y) : PKT = SampleNum : PKPT = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         y = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         g.graphics.DrawLine(BT, CInt(PW * 0.03 + X1), CInt(T0 + PH * 0.65),
                             CInt(PW * 0.03 + x), CInt(y + PH * 0.65)) : T0 = y
                     Case 3 ' vertical
                         y = WaveV(SampleNum) : SS1 = SH
                         HPVV = Math.Abs(y)
-                        If Math.Abs(y) > PKVV Then PKVV = Math.Abs(y) : PKV = SampleNum : PKPV = Y0 / 2 + y / GraphBits * Y0 * SS1
+                        If Math.Abs(y) > PKVV Then PKVV = Math.Abs(y) : PKV = SampleNum : PKPV = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         y = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         g.graphics.DrawLine(BV, CInt(PW * 0.03 + X1), CInt(V0 + PH * 0.75),
                             CInt(PW * 0.03 + x), CInt(y + PH * 0.75)) : V0 = y
                     Case 4 ' air pressure
                         y = WaveA(SampleNum) : SS1 = ASH
-                        If Math.Abs(y) > PKAA Then PKAA = Math.Abs(y) : PKA = SampleNum : PKPA = Y0 / 2 + y / GraphBits * Y0 * SS1
+                        If Math.Abs(y) > PKAA Then PKAA = Math.Abs(y) : PKA = SampleNum : PKPA = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         y = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         g.graphics.DrawLine(BA, CInt(PW * 0.03 + X1), CInt(A0 + PH * 0.85),
                             CInt(PW * 0.03 + x), CInt(y + PH * 0.85)) : A0 = y
