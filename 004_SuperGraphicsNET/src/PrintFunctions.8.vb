@@ -69,8 +69,10 @@ Partial Public Class PrintFunctions
     'expand top section
     Private Function Print_Top(ByVal g, ByVal PW, ByVal PH)
 
-        MSC = g.Graphics.MeasureString(CustomerName, New Font("Times New Roman", 20))
-        g.Graphics.DrawString(CustomerName, New Font("Times New Roman", 20), BrM, (PW * 0.5) - (MSC.Width * 0.5), PH * 0.01)
+        Using NameFont As New Font("Times New Roman", 20)
+            MSC = g.Graphics.MeasureString(CustomerName, NameFont)
+            g.Graphics.DrawString(CustomerName, NameFont, BrM, (PW * 0.5) - (MSC.Width * 0.5), PH * 0.01)
+        End Using
         g.Graphics.DrawString("Executable: v5.0 15Mar2014", EightItalicfont, Brushes.Black, PW * 0.01, PH * 0.025)
         MS = g.Graphics.MeasureString("Example Instruments Inc.", EightItalicfont)
         g.Graphics.DrawString("Example Instruments Inc.", EightItalicfont, Brushes.Black, PW - MS.Width, PH * 0.025)
