@@ -68,7 +68,7 @@ Partial Public Class PrintFunctions
         EightFont = New Font("Times New Roman", 8, FontStyle.Regular)
 
         NineItalicFont = New Font("Times New Roman", 9, FontStyle.Italic)
-        NineFont = New Font("Times New Roman", 9, FontStyle.Bold)
+        NineFont = New Font("Times New Roman", 9, FontStyle.Regular)
         NineBoldFont = New Font("Times New Roman", 9, FontStyle.Bold)
         NineBoldItalicFont = New Font("Times New Roman", 9, FontStyle.Bold Or FontStyle.Italic)
         TenFont = New Font("Times New Roman", 10)
@@ -177,6 +177,7 @@ Partial Public Class PrintFunctions
         Dim PrintPreview As New PrintPreviewDialog
         Dim PrintDocument As New PrintDocument
 
+        TempDocument = New PdfDocument
         TempDocument.LoadFromFile(Directory.GetCurrentDirectory & "\SGx2tmp.PDF")
         PrintDocument = TempDocument.PrintDocument
 
@@ -184,8 +185,10 @@ Partial Public Class PrintFunctions
         PrintPreview.ShowDialog()
 
         Dim pd As New PrintDialog
-        pd.ShowDialog()
-        PrintDocument = New Drawing.Printing.PrintDocument
+        Dim PrintChosen As Boolean = (pd.ShowDialog() = DialogResult.OK)
+        PrintDocument1 = New Drawing.Printing.PrintDocument
+        PrintDocument = PrintDocument1
+        PrintDocument.PrinterSettings = pd.PrinterSettings
         PageSetupDialog1 = New PageSetupDialog()
         Dim Paps As New System.Drawing.Printing.PrinterSettings
         PrintDocument.DefaultPageSettings = PageSetupDialog1.PageSettings ' this property includes desired printer
@@ -206,9 +209,13 @@ Partial Public Class PrintFunctions
                 End If
 
             Case "P"
-                PrintDocument.Print()
+                If PrintChosen Then PrintDocument.Print()
             Case Else
         End Select
+        PrintPreview.Dispose()
+        pd.Dispose()
+        TempDocument.Close()
+        TempDocument.Dispose()
     End Sub
 
 #End Region
