@@ -135,6 +135,7 @@ Partial Public Class PrintFunctions2023
         TempTime = EDate
         ' File number 1 is reused, so each call overwrites the previous export.
         FileOpen(1, "c:\SUPERGRAPHICS2020\csvexp.txt", OpenMode.Output)
+        Try
         Dim BarSummaryCounter As Integer = 1
         Dim RPCounter As Integer = 1
         If sp > 0 Then
@@ -142,7 +143,7 @@ Partial Public Class PrintFunctions2023
             Do While sp - 734 < EBarDL / 2 And sp <> 0
                 sp += 1
                 sp = Find_Starting_Point(Key, 4, sp)
-                If sp - 734 < EBarDL / 2 Then ' 714 was taken out and changed to 734
+                If sp - 734 < EBarDL / 2 And sp <> 0 Then ' 714 was taken out and changed to 734
                     ReDim Preserve BSummaryPeaks(2, RPCounter)
                     Dim VPP As Single
                     ' Fields sit at fixed offsets before each marker and are read high byte first.
@@ -188,7 +189,7 @@ Partial Public Class PrintFunctions2023
                     End If
 
 
-                    VPP = FCN((sp - 140)) * 65535 + FCN((sp - 139)) * 4096 + FCN((sp - 138)) * 256 + FCN((sp - 137))
+                    VPP = FCN((sp - 140)) * 16777216L + FCN((sp - 139)) * 65536L + FCN((sp - 138)) * 256 + FCN((sp - 137))
 
                     ALSE = Format(((Math.Sqrt(VPP)) / (2 ^ GraphBits / 2) * (ESST / SAMP / 100) * DUConv), "##0.0##")
 
@@ -227,7 +228,9 @@ Partial Public Class PrintFunctions2023
                 End If
             Loop
         End If
+        Finally
         FileClose(1)
+        End Try
         Return BSummaryPeaks
     End Function
 End Class
