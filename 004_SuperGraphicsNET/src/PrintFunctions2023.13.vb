@@ -373,7 +373,7 @@ Partial Public Class PrintFunctions2023
     ''' </summary>
     Private Function PortWave(ByVal g, ByVal PW, ByVal PH)
         Dim UpperMarginY As Single = PW * 0.08
-        Dim Grid_Width As Single = PW * 0.8
+        Dim Grid_Width As Single = PW * 0.6
         Dim Grid_Height As Single = PH * 0.08
         Dim CL1 As Single = 0.01
         Dim CL2 As Single = 0.12
@@ -483,7 +483,7 @@ Partial Public Class PrintFunctions2023
 
         PortCal(g, PW, PH)
         AddTopHeaderGrid(g, PW, PH)
-        AddBottomHeaderGrid(g, PW, PH, Grid_Width)
+        AddBottomHeaderGrid(g, PW, PH, PW * 0.8)
     End Function
 
     ''' <summary>

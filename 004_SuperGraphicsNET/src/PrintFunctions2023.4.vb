@@ -53,23 +53,23 @@ Partial Public Class PrintFunctions2023
                 If Amps < 0 Then Amps = 0
                 Select Case w
                     Case 1
-                        g.canvas.DrawLine(BL, PW * 0.88 + StartX, starty + PH * PenSet, PW * 0.88 + EndX, Amps + PH * PenSet)
+                        g.canvas.DrawLine(BL, PW * 0.88 - rectX + StartX, starty + PH * PenSet, PW * 0.88 - rectX + EndX, Amps + PH * PenSet)
                         ' Keeping this endpoint makes the next segment start where this one ended,
                         ' joining the segments into one line.
                         starty = Amps
                     Case 2
                         ' Bands are 0.12 of the page height apart and each is 0.08 high, leaving a
                         ' gap of 0.04 between traces.
-                        g.canvas.DrawLine(BT, PW * 0.88 + StartX, EndY + PH * PenSet + PH * 0.12, PW * 0.88 + EndX, Amps + PH * PenSet + PH * 0.12)
+                        g.canvas.DrawLine(BT, PW * 0.88 - rectX + StartX, EndY + PH * PenSet + PH * 0.12, PW * 0.88 - rectX + EndX, Amps + PH * PenSet + PH * 0.12)
                         EndY = Amps
                     Case 3
-                        g.canvas.DrawLine(BV, PW * 0.88 + StartX, Amps2 + PH * PenSet + PH * 0.24, PW * 0.88 + EndX, Amps + PH * PenSet + PH * 0.24)
+                        g.canvas.DrawLine(BV, PW * 0.88 - rectX + StartX, Amps2 + PH * PenSet + PH * 0.24, PW * 0.88 - rectX + EndX, Amps + PH * PenSet + PH * 0.24)
                         Amps2 = Amps
                     Case 4
                         ' The fourth trace is drawn, and Amps3 updated, only when Grafs starts
                         ' with "S".
                         If Mid(Grafs, 1, 1) = "S" Then
-                            g.canvas.DrawLine(BM, PW * 0.88 + StartX, Amps3 + PH * PenSet + PH * 0.36, PW * 0.88 + EndX, Amps + PH * PenSet + PH * 0.36)
+                            g.canvas.DrawLine(BM, PW * 0.88 - rectX + StartX, Amps3 + PH * PenSet + PH * 0.36, PW * 0.88 - rectX + EndX, Amps + PH * PenSet + PH * 0.36)
                             Amps3 = Amps
                         End If
                 End Select
