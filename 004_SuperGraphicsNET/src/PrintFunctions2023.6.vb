@@ -58,8 +58,8 @@ Partial Public Class PrintFunctions2023
 
             row2023.Cells(1).Value = EDate.ToString("dd-MMM-yyyy hh:mm:ss tt") & " (" & NumSecs & IIf(NumSecs = 1, " second)", " seconds)")
         Else
-            ' TS.Hours drops whole days, so a 26-hour span prints as "2hr".
-            row2023.Cells(1).Value = EDate.ToString("dd-MMM-yyyy HH:mm:ss") & " (" & TS.Hours & "hr " & TS.Minutes & "min)"
+            ' Whole days are counted into the hours, so a 26-hour span prints as "26hr".
+            row2023.Cells(1).Value = EDate.ToString("dd-MMM-yyyy HH:mm:ss") & " (" & Int(TS.TotalHours) & "hr " & TS.Minutes & "min)"
         End If
 
         row2023.Cells(2).Value = "Model Number:"
@@ -235,7 +235,7 @@ Partial Public Class PrintFunctions2023
                         Case 4
                             grid20.Columns(GI).Width = PW * 0.15
                         Case 5
-                            grid20.Columns(GI).Width = PW * 0.3
+                            grid20.Columns(GI).Width = PW * 0.075
                         Case Else
                     End Select
             End Select
