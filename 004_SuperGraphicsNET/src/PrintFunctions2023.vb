@@ -81,8 +81,8 @@ Partial Public Class PrintFunctions2023
 
         EightFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 8, FontStyle.Regular))
 
-        NineItalicFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 8, FontStyle.Italic))
-        NineFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold))
+        NineItalicFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Italic))
+        NineFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Regular))
         NineBoldFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold))
         NineBoldItalicFont = New Spire.Pdf.Graphics.PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold Or FontStyle.Italic))
 
