@@ -381,8 +381,8 @@ Public Class SuperAutoSerial
         End If
         ' The last stored and last downloaded event numbers come from the byte pairs at SP+36 and
         ' SP+38.
-        AllGraphs(_GraphIndex).LastStored = Convert.ToUInt16(Hex(FromNSB(SP + 36)) & Hex(FromNSB(SP + 37)), 16)
-        AllGraphs(_GraphIndex).LastDL = Convert.ToUInt16(Hex(FromNSB(SP + 38)) & Hex(FromNSB(SP + 39)), 16)
+        AllGraphs(_GraphIndex).LastStored = Convert.ToUInt16(Hex(FromNSB(SP + 36)).PadLeft(2, "0"c) & Hex(FromNSB(SP + 37)).PadLeft(2, "0"c), 16)
+        AllGraphs(_GraphIndex).LastDL = Convert.ToUInt16(Hex(FromNSB(SP + 38)).PadLeft(2, "0"c) & Hex(FromNSB(SP + 39)).PadLeft(2, "0"c), 16)
         ' NSEvents is computed once here and reported as LeftDL; the downloads below do not lower
         ' it.
         NSEvents = AllGraphs(_GraphIndex).LastStored - AllGraphs(_GraphIndex).LastDL
@@ -506,6 +506,7 @@ Public Class SuperAutoSerial
             CheckCRC = False
             Dim BytesReceivedTotal As Integer = 0       '(Grand total of all buffer data read so far.)
             Dim BytesReceivedCount As Integer = 0       'Bytes received count (for each read of the buffer).
+            Dim OBStart As Integer = 0
             OK2GO = False
             If CRCProcess = 5 Then CheckCRC = True
             If CRCProcess = 1 Then
@@ -548,14 +549,15 @@ Public Class SuperAutoSerial
                                 ' e.g. 00000042 gives OB = 42. Non-digits there throw out of
                                 ' NSCommMain.
                                 OB = Convert.ToUInt32(DF)
+                                OBStart = SP
                                 CheckCRC = True
                             End If
                         End If
                         ' Keeps the two indexes of the CR LF test below from going negative when
                         ' only one byte has arrived.
-                        If BytesReceivedTotal < 2 Then BytesReceivedTotal = 2
+                        Dim CRLFEnd As Integer = Math.Max(BytesReceivedTotal, 2)
                         'CrLf only returned on events processed and only when no events found in the database.
-                        If CRCProcess = 5 And FromNSBTmp(BytesReceivedTotal - 2) = 13 And FromNSBTmp(BytesReceivedTotal - 1) = 10 Then
+                        If CRCProcess = 5 And FromNSBTmp(CRLFEnd - 2) = 13 And FromNSBTmp(CRLFEnd - 1) = 10 Then
                             FromNSB = New Byte(BytesReceivedTotal) {}
                             FromNSB = FromNSBTmp
                             SP = -1
@@ -588,7 +590,7 @@ Public Class SuperAutoSerial
                     Form1.txtLOCAL.Refresh()                                'Refresh text in display to enable viewing.
                 End If
             Loop Until _
-                    BytesReceivedTotal >= OB _
+                    BytesReceivedTotal >= OBStart + OB _
                     Or (Now > CO.AddSeconds(AllGraphs(_GraphIndex).CDelay)) _
                     Or OK2GO _
                 Or Not _COMPort.CDHolding
@@ -886,6 +888,7 @@ Public Class SuperAutoSerial
                     If GraphEventID = EFN(KK) Then  'If we find a downloaded event in the array
                         EventFound = True               'set flag on and...
                         NSEvents = NSEvents - 1         'don't display as event needing to be downloaded.
+                        Exit For
                     End If
                 Next
                 If Not EventFound And _COMPort.CDHolding Then
