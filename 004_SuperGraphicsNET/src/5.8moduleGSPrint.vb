@@ -807,6 +807,7 @@ Partial Public Class NewPrintFunctions
                 Dim LineC As String
                 Dim BOMCC As String
                 Dim BOMP As New ArrayList
+                Dim BOMStarts As New ArrayList
                 For Each Data As String In BOMData
                     BOMC = 0
                     ' Lines are read as <key>-Line1, -Line2 and onward until the default value
@@ -819,6 +820,7 @@ Partial Public Class NewPrintFunctions
                         If Not BOMCC = "~0,0/0,0/0,0]" Then
                             Dim sp As Integer
                             sp = BOMCC.IndexOf("~")
+                            BOMStarts.Add(BOMP.Count)
 
                             ' After ~ the value holds x,y pairs each ended by /. Only pairs
                             ' followed by / are read; the text after the last / is not.
@@ -844,15 +846,15 @@ Partial Public Class NewPrintFunctions
                         End If
                     Loop Until BOMCC = "~0,0/0,0/0,0]"
                 Next
-                ' Points from all lines and standards share one list, so every adjacent pair is a
-                ' candidate segment. Temp1 <= Temp3 skips segments whose x goes backwards, and the
-                ' Step 2 bound guarantees four items.
+                ' Points from all lines and standards share one list. A segment is skipped where
+                ' the next line starts, and Temp1 <= Temp3 skips segments whose x goes backwards;
+                ' the Step 2 bound guarantees four items.
                 For BOMC = 0 To BOMP.Count - 3 Step 2
                     Dim Temp1, Temp2, Temp3, Temp4 As Single
                     Temp1 = BOMP.Item(BOMC) : Temp2 = BOMP.Item(BOMC + 1)
                     Temp3 = BOMP.Item(BOMC + 2) : Temp4 = BOMP.Item(BOMC + 3)
                     If LandOrPort = True Then
-                        If Temp1 <= Temp3 Then
+                        If Temp1 <= Temp3 And Not BOMStarts.Contains(BOMC + 2) Then
                             ' x is logarithmic: 0.6 PW at 1 and 0.185 PW per decade, so 10 maps to
                             ' 0.785 PW. y is 0.95 PH less (0.4 PH / 3) / (log10(v) + 2), so v = 1
                             ' gives 0.95 PH - 0.067 PH. Values must be positive, and v at or below
@@ -861,7 +863,7 @@ Partial Public Class NewPrintFunctions
                         End If
                     End If
                     If Not LandOrPort = True Then
-                        If Temp1 <= Temp3 Then
+                        If Temp1 <= Temp3 And Not BOMStarts.Contains(BOMC + 2) Then
                             ' Portrait draws the same curve three times, starting at 10, 40 and 70
                             ' % of PW with 0.1 PW per decade, in the band from 80 to 98 % of PH.
                             g.canvas.DrawLine(B1, (PW * 0.1) + ((PW * 0.1) * Math.Log10(Temp1)), (PH * 0.8) + ((PH * 0.18) - (((PH * 0.18) / 3) / (Math.Log10(Temp2) + 2))), (PW * 0.1) + ((PW * 0.1) * Math.Log10(Temp3)), (PH * 0.8) + ((PH * 0.18) - (((PH * 0.18) / 3) / (Math.Log10(Temp4) + 2))))

@@ -134,6 +134,7 @@ Partial Public Class PrintFunctions2023
                 Dim newchannel As String
                 Dim breakarray() As String
                 Dim breaks As New ArrayList
+                Dim linestarts As New ArrayList
                 For Each item In FPStandards
                     StandardName = item
                     ycol = 0
@@ -149,6 +150,7 @@ Partial Public Class PrintFunctions2023
                             Dim hz As Double
                             Dim ss As String
                             tracestart = newchannel.IndexOf("~")
+                            linestarts.Add(breaks.Count)
                             Do Until newchannel.IndexOf("/", tracestart + 1) = -1
                                 ' Only pairs followed by a "/" are read; the text after the last
                                 ' "/" is not. For "~1,0.5/4,0.75/10,2]" the pairs 1,0.5 and 4,0.75
@@ -180,10 +182,9 @@ Partial Public Class PrintFunctions2023
                     globy1 = breaks.Item(lp + 1)
                     globx2 = breaks.Item(lp + 2)
                     globy2 = breaks.Item(lp + 3)
-                    ' All lines of all standards share one list, so consecutive points join across
-                    ' line boundaries; a segment is skipped when frequency goes backwards, which
-                    ' keeps the end of one line from joining a next line that starts lower.
-                    If globx1 <= globx2 Then
+                    ' All lines of all standards share one list; a segment is skipped where the next
+                    ' line starts, and where frequency goes backwards.
+                    If globx1 <= globx2 And Not linestarts.Contains(lp + 2) Then
                         ' Log scales: x spans two decades, 1 Hz at t and 100 Hz at t + x; y spans
                         ' three decades, 0.01 at y + aX, 1 at y + aX/3, 10 at y. Log10 of 0 gives
                         ' -Infinity.
