@@ -61,8 +61,8 @@ Partial Public Class NewPrintFunctions
         EightFont = New PdfTrueTypeFont(New Font("Times New Roman", 8, FontStyle.Regular))
         ' NineItalicFont is created at 8 pt and NineFont is bold; go by the sizes and styles here,
         ' not the names.
-        NineItalicFont = New PdfTrueTypeFont(New Font("Times New Roman", 8, FontStyle.Italic))
-        NineFont = New PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold))
+        NineItalicFont = New PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Italic))
+        NineFont = New PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Regular))
         NineBoldFont = New PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold))
         NineBoldItalicFont = New PdfTrueTypeFont(New Font("Times New Roman", 9, FontStyle.Bold Or FontStyle.Italic))
         TenFont = New PdfTrueTypeFont(New Font("Times New Roman", 10, FontStyle.Regular))
