@@ -279,11 +279,11 @@ Partial Public Class PrintFunctions2023
                 g.canvas.Drawpie(B1, tld / 2 + (PKA * kld / (NumSAMP + NumPBSamp)) + (PW * 0.03), PKPA + (PH * 0.85) - 2.5, 5, 5, 0, 360)
             End If
         Else
-            g.canvas.Drawpie(B1, tld / 2 + (PKL * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPL + (PH * 0.55) - 2.5, 5, 5, 0, 360)
-            g.canvas.Drawpie(B1, tld / 2 + (PKT * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPT + (PH * 0.65) - 2.5, 5, 5, 0, 360)
-            g.canvas.Drawpie(B1, tld / 2 + (PKV * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPV + (PH * 0.75) - 2.5, 5, 5, 0, 360)
+            g.canvas.Drawpie(B1, tld / 2 + ((PKL - GlobalZoomX1) * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPL + (PH * 0.55) - 2.5, 5, 5, 0, 360)
+            g.canvas.Drawpie(B1, tld / 2 + ((PKT - GlobalZoomX1) * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPT + (PH * 0.65) - 2.5, 5, 5, 0, 360)
+            g.canvas.Drawpie(B1, tld / 2 + ((PKV - GlobalZoomX1) * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPV + (PH * 0.75) - 2.5, 5, 5, 0, 360)
             If Grafs.Substring(0, 1) = "S" Then
-                g.canvas.Drawpie(B1, tld / 2 + (PKA * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPA + (PH * 0.85) - 2.5, 5, 5, 0, 360)
+                g.canvas.Drawpie(B1, tld / 2 + ((PKA - GlobalZoomX1) * kld / (GlobalZoomX2 - GlobalZoomX1 + 1)) + (PW * 0.03), PKPA + (PH * 0.85) - 2.5, 5, 5, 0, 360)
             End If
         End If
 
