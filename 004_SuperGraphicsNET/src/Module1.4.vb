@@ -195,11 +195,11 @@ Partial Module Module1
 
             FileToUse = NSNames(i)
 
-            ' These extension checks are case sensitive. An extension that matches none of them
+            ' These extension checks ignore case. An extension that matches none of them
             ' leaves NSType as it was for the previous file.
-            If System.IO.Path.GetExtension(FileToUse) = ".NSZ" Then NSType = "NS7"
-            If System.IO.Path.GetExtension(FileToUse) = ".NS8" Then NSType = "NS8"
-            If System.IO.Path.GetExtension(FileToUse) = ".NSB" Then NSType = "NS5"
+            If UCase(System.IO.Path.GetExtension(FileToUse)) = ".NSZ" Then NSType = "NS7"
+            If UCase(System.IO.Path.GetExtension(FileToUse)) = ".NS8" Then NSType = "NS8"
+            If UCase(System.IO.Path.GetExtension(FileToUse)) = ".NSB" Then NSType = "NS5"
 
             ' Check to see if we have to fool this by the Graph Type Coming in is NS5400 or NS7000
             If NSType = "NS5" Then

@@ -135,8 +135,8 @@ Partial Public Class PrintFunctions2023
         Dim dim1()() As String
         For i = 0 To ExportArrayMode.count - 1
             FileToUse = ExportArrayName(i)
-            If System.IO.Path.GetExtension(FileToUse) = ".NSZ" Then NSType = "NS7"
-            If System.IO.Path.GetExtension(FileToUse) = ".NS8" Then NSType = "NS8"
+            If UCase(System.IO.Path.GetExtension(FileToUse)) = ".NSZ" Then NSType = "NS7"
+            If UCase(System.IO.Path.GetExtension(FileToUse)) = ".NS8" Then NSType = "NS8"
             Call Get7100Data(True)
             ' Row 0 holds the header string, so event rows are shifted up by one.
             ReDim Preserve sourcedata(i + 1)
