@@ -43,7 +43,7 @@ Partial Public Class PrintFunctions
                 Select Case L
                     Case 1 ' longitudinal 
                         y = WaveL(SampleNum) : SS1 = SH
-                        HPVL = y
+                        HPVL = Math.Abs(y)
                         If Math.Abs(y) > PKLL Then PKLL = Math.Abs(y) : PKL = SampleNum : PKPL = Y0 / 2 + y / 2 ^ (GraphBits) * Y0 * SS1
                         ' Zero sits at mid-band. A full-scale sample moves Y0 * SS1 from it, and
                         ' the bands start at 0.55, 0.65, 0.75 and 0.85 of PH.
