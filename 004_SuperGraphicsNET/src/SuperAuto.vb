@@ -227,18 +227,19 @@ Public Class SuperAuto
                             If TrueEnd2 >= 15 And StartPoint > 0 And OK2GO Then
                                 ' The reply length is eight ASCII digits just after the
                                 ' 6-character header. For example, "DCMx01" followed by "00000120"
-                                ' gives ExpectedBytes = 120. TrueEnd2 >= 15 makes sure those
-                                ' digits have arrived.
+                                ' gives ExpectedBytes = StartPoint + 120. TrueEnd2 >= 15 makes sure
+                                ' those digits have arrived.
                                 For x = StartPoint + 6 To StartPoint + 13
                                     SearchChar &= Convert.ToChar(RIB(x))
                                 Next
-                                ExpectedBytes = Convert.ToUInt32(SearchChar)
+                                ExpectedBytes = StartPoint + Convert.ToUInt32(SearchChar)
                                 Solved = True
                             End If
                         End If
                         ' A DEMx01 reply is only checked once the latest data ends in CR LF. RIB
                         ' is only updated here for DEMx01, and not after the loop.
-                        If CStr(NSResponse) = "DEMx01" And RIBIn(TrueEnd2 - 2) = 13 And RIBIn(TrueEnd2 - 1) = 10 Then   'Sub checks for DEMx01 return
+                        Dim CRLFEnd As Integer = Math.Max(TrueEnd2, 2)
+                        If CStr(NSResponse) = "DEMx01" And RIBIn(CRLFEnd - 2) = 13 And RIBIn(CRLFEnd - 1) = 10 Then   'Sub checks for DEMx01 return
                             ReDim RIB(TrueEnd2)   'What is needed at the end of every change to the RIB array in a function
                             RIB = RIBIn
                             StartPoint = 0

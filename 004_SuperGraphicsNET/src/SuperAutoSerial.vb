@@ -1220,12 +1220,14 @@ Public Class SuperAutoSerial
                                 For KK = StartPoint + 6 To StartPoint + 13 'To find out the output bytelength.
                                     DF = DF & Convert.ToChar(RIB(KK))
                                 Next
-                                ' Parsed as UInt16 here, so only lengths up to 65535 are read.
-                                OB = Convert.ToUInt16(DF)
+                                ' Parsed as UInt16 here, so only lengths up to 65535 are read. The
+                                ' length counts from the reply's start.
+                                OB = StartPoint + Convert.ToUInt16(DF)
                                 CheckCRC = True
                             End If
                         End If
-                        If CStr(NSResponse) = "DEMx01" And FromNSBTmp(BytesReceivedTotal - 2) = 13 And FromNSBTmp(BytesReceivedTotal - 1) = 10 Then
+                        Dim CRLFEnd As Integer = Math.Max(BytesReceivedTotal, 2)
+                        If CStr(NSResponse) = "DEMx01" And FromNSBTmp(CRLFEnd - 2) = 13 And FromNSBTmp(CRLFEnd - 1) = 10 Then
                             ReDim RIB(BytesReceivedTotal)
                             RIB = FromNSBTmp
                             StartPoint = 0
