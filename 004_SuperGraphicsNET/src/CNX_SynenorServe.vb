@@ -336,6 +336,7 @@ Module CNX_SynenorServe
         End If
     End Function
     Private Function Retrieve_Link_Data(ByVal STO As Integer, ByVal RTO As Integer)
+        ri = ""
         Try
             NewClient.SendTimeout = STO * 1000
             NewClient.ReceiveTimeout = RTO * 1000
