@@ -78,6 +78,22 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub AnEventWithNoAirReadingLoadsItsOwnModeAndPeaks()
+        EventFiles.WriteNS8Bar(Path.Combine(Folder, "B.NS8"))
+        EventFiles.WriteNS8Wave(Path.Combine(Folder, "Q.NS8"))
+        Dim b() As Byte = File.ReadAllBytes(Path.Combine(Folder, "Q.NS8"))
+        b(38 + 484) = 0 : b(38 + 485) = 0 ' the air peak, 38 bytes past the file's start
+        File.WriteAllBytes(Path.Combine(Folder, "Q.NS8"), b)
+        Using f = StartForm1()
+            Assert.True(f.Get_Event(False, "B.NS8"))
+            Assert.True(f.Get_Event(False, "Q.NS8"))
+            Assert.Equal("0A", NSMode)
+            Assert.Equal(1.0, CDbl(ELPPV), 3)
+            Assert.Equal(0.0, CDbl(EdB))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFileThatIsNotAnEventIsRefused()
         File.WriteAllText(Path.Combine(Folder, "BAD.NSZ"), New String("x"c, 2000))
         Using f = StartForm1()

@@ -176,6 +176,12 @@ Public Class Form3Tests
                                  c.DataGridView1.Rows.Add("4", "0.2")
                                  c.DataGridView1.Rows.Add("100", "1")
                                  c.SaveLine.PerformClick()
+                                 ' A line with a blank value is not saved.
+                                 Mouse(c.ListBox1, "OnMouseDown", MouseButtons.Right, c.ListBox1.GetItemRectangle(1).Location + New Size(5, 5))
+                                 c.ToolStripMenuItem7.PerformClick()
+                                 c.DataGridView1.Rows.Add("5", "0.3")
+                                 c.DataGridView1.Rows.Add("50", "")
+                                 c.SaveLine.PerformClick()
                              End Using
                              c.ListBox1.SetSelected(1, True)
                              Mouse(c.ListBox1, "OnMouseUp", MouseButtons.Left, c.ListBox1.GetItemRectangle(1).Location + New Size(5, 5))
@@ -186,6 +192,7 @@ Public Class Form3Tests
             Assert.Equal("TestStd]Test Std", GetSetting("SuperGraphics2020", "BOMStandards", "BOM1"))
             Assert.Equal("~10,0.5/40,2/", GetSetting("SuperGraphics2020", "BOMStandards", "TestStd-Line1"))
             Assert.Equal("~4,0.2/100,1/", GetSetting("SuperGraphics2020", "BOMStandards", "TestStd-Line2"))
+            Assert.Equal("", GetSetting("SuperGraphics2020", "BOMStandards", "TestStd-Line3"))
         End Using
     End Sub
 

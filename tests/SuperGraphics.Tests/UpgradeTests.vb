@@ -22,9 +22,9 @@ Public Class UpgradeTests
     ''' <summary>
     ''' Serves a BETA and a RELEASE build, each with its notes file, and clicks Upgrade.
     ''' </summary>
-    Private Sub Upgrade(ByVal choice As String, ByVal beta As String, ByVal release As String)
+    Private Sub Upgrade(ByVal choice As String, ByVal beta As String, ByVal release As String, Optional ByVal older As String = "")
         Directory.CreateDirectory(Served)
-        File.WriteAllText(Path.Combine(Served, "GetSGx2.TXT"), beta & "><01DEC2026" & vbCrLf & release & "><01NOV2026" & vbCrLf)
+        File.WriteAllText(Path.Combine(Served, "GetSGx2.TXT"), beta & "><01DEC2026" & vbCrLf & release & "><01NOV2026" & vbCrLf & older)
         For Each name In {beta, release, "BETA.txt", "RLS.txt"}
             File.WriteAllText(Path.Combine(Served, name), "bytes of " & name)
         Next
@@ -81,6 +81,12 @@ Public Class UpgradeTests
         Assert.Equal("bytes of SGx2_RLS.exe", File.ReadAllText(Path.Combine(Folder, "SGx2_RLS.exe")))
         Assert.Equal("bytes of RLS.txt", File.ReadAllText(Path.Combine(Folder, "RLS.txt")))
         Assert.False(File.Exists(Path.Combine(Folder, "SGx2_BETA.exe")))
+    End Sub
+
+    <Fact>
+    Public Sub AListOfFourBuildsStillOffersTheFirstTwo()
+        Upgrade(RELEASE, "SGx2_BETA.exe", "SGx2_RLS.exe", "SGx2_0901_RLS.exe><01SEP2026" & vbCrLf & "SGx2_0801_RLS.exe><01AUG2026" & vbCrLf)
+        Assert.Equal("bytes of SGx2_RLS.exe", File.ReadAllText(Path.Combine(Folder, "SGx2_RLS.exe")))
     End Sub
 
     <Fact>
