@@ -153,53 +153,53 @@ Module CNX_SynenorServe
                     Dim iFilez As String = "You are running SGx2 v." & Application.ProductVersion & " / " & Application.ProductName & vbNewLine & vbNewLine & "Available SuperGraphics II upgrades:" & vbNewLine & vbNewLine
                     Try
 
-                    If InStr(1, Application.ProductName, "(") = 0 Then
-                        CurrDate = BuildUniversalDate(Application.ProductName)
-                        CurriHRelease = ""
-                    Else
-                        CurrDate = BuildUniversalDate(Application.ProductName.Substring(0, InStr(1, Application.ProductName, "(") - 1))
-                        CurriHRelease = Application.ProductName.Substring(InStr(1, Application.ProductName, "("), InStr(1, Application.ProductName, ")") - InStr(1, Application.ProductName, "(") - 1)
-                    End If
-                    Do While ReadPDFFile.Peek <> -1
-                        tline = ReadPDFFile.ReadLine()
-                        If tline <> vbNullString Then
-                            array_of_contents = Split(tline, "><")
-                            UpgradeS = False
-                            Dim FileDate As Date
-                            Dim FileiHRelease As String
-                            If InStr(1, array_of_contents(1), "(") = 0 Then
-                                FileDate = BuildUniversalDate(array_of_contents(1))
-                                FileiHRelease = ""
-                            Else
-                                FileDate = BuildUniversalDate(array_of_contents(1).substring(0, InStr(1, array_of_contents(1), "(") - 1))
-                                FileiHRelease = array_of_contents(1).Substring(InStr(1, array_of_contents(1), "("), InStr(1, array_of_contents(1), ")") - InStr(1, array_of_contents(1), "(") - 1)
-                            End If
-                            For iarray = 0 To array_of_contents.Length - 1 Step 2
-                                Dim UpDaterz As String = ""
-                                If FileDate > CurrDate Then
-                                    UpDaterz = " <RECOMMENDED>"
-                                    NewVerAva = True
-                                ElseIf FileDate < CurrDate Then
-                                    UpDaterz = " <OLDER>"
-                                ElseIf FileDate = CurrDate Then
-                                    If FileiHRelease > CurriHRelease Then
+                        If InStr(1, Application.ProductName, "(") = 0 Then
+                            CurrDate = BuildUniversalDate(Application.ProductName)
+                            CurriHRelease = ""
+                        Else
+                            CurrDate = BuildUniversalDate(Application.ProductName.Substring(0, InStr(1, Application.ProductName, "(") - 1))
+                            CurriHRelease = Application.ProductName.Substring(InStr(1, Application.ProductName, "("), InStr(1, Application.ProductName, ")") - InStr(1, Application.ProductName, "(") - 1)
+                        End If
+                        Do While ReadPDFFile.Peek <> -1
+                            tline = ReadPDFFile.ReadLine()
+                            If tline <> vbNullString Then
+                                array_of_contents = Split(tline, "><")
+                                UpgradeS = False
+                                Dim FileDate As Date
+                                Dim FileiHRelease As String
+                                If InStr(1, array_of_contents(1), "(") = 0 Then
+                                    FileDate = BuildUniversalDate(array_of_contents(1))
+                                    FileiHRelease = ""
+                                Else
+                                    FileDate = BuildUniversalDate(array_of_contents(1).substring(0, InStr(1, array_of_contents(1), "(") - 1))
+                                    FileiHRelease = array_of_contents(1).Substring(InStr(1, array_of_contents(1), "("), InStr(1, array_of_contents(1), ")") - InStr(1, array_of_contents(1), "(") - 1)
+                                End If
+                                For iarray = 0 To array_of_contents.Length - 1 Step 2
+                                    Dim UpDaterz As String = ""
+                                    If FileDate > CurrDate Then
                                         UpDaterz = " <RECOMMENDED>"
                                         NewVerAva = True
-                                    ElseIf FileiHRelease < CurriHRelease Then
+                                    ElseIf FileDate < CurrDate Then
                                         UpDaterz = " <OLDER>"
-                                    ElseIf FileiHRelease = CurriHRelease Then
-                                        UpDaterz = " <IDENTICAL>"
+                                    ElseIf FileDate = CurrDate Then
+                                        If FileiHRelease > CurriHRelease Then
+                                            UpDaterz = " <RECOMMENDED>"
+                                            NewVerAva = True
+                                        ElseIf FileiHRelease < CurriHRelease Then
+                                            UpDaterz = " <OLDER>"
+                                        ElseIf FileiHRelease = CurriHRelease Then
+                                            UpDaterz = " <IDENTICAL>"
+                                        End If
                                     End If
-                                End If
-                                iFilez &= IIf(InStr(1, array_of_contents(iarray), BUT_YES) > 0, "BETA EXE", IIf(InStr(1, array_of_contents(iarray), "RLS") > 0, "RELEASED EXE", "N/A")) & " " & array_of_contents(iarray + 1) & UpDaterz & vbNewLine
+                                    iFilez &= IIf(InStr(1, array_of_contents(iarray), BUT_YES) > 0, "BETA EXE", IIf(InStr(1, array_of_contents(iarray), "RLS") > 0, "RELEASED EXE", "N/A")) & " " & array_of_contents(iarray + 1) & UpDaterz & vbNewLine
 
-                                If icounter + 1 < MakeArray.Length Then
-                                    Array.Copy(array_of_contents, iarray, MakeArray, icounter, 2)
-                                End If
-                                icounter = icounter + 2
-                            Next
-                        End If
-                    Loop
+                                    If icounter + 1 < MakeArray.Length Then
+                                        Array.Copy(array_of_contents, iarray, MakeArray, icounter, 2)
+                                    End If
+                                    icounter = icounter + 2
+                                Next
+                            End If
+                        Loop
                     Finally
                         ReadPDFFile.Close()
                     End Try

@@ -304,20 +304,20 @@ Partial Public Class Form2
             STW = New StreamWriter(FS)
             Try
 
-            inpString = ""
-            ' Fields are joined by "[[", so text containing "[[" shifts the fields that follow
-            ' when the line is split.
-            inpString = IIf(IsDBNull(txtCompany.Text), "NoCompany", txtCompany.Text)                '(0)Company
-            inpString &= "[[" & IIf(IsDBNull(txtLocation.Text), "NoLocation", txtLocation.Text)            '(1)Location
-            inpString &= "[[" & IIf(IsDBNull(txtOperator.Text), "", txtOperator.Text)    '(2)Operator
-            inpString &= "[[" & IIf(IsDBNull(txtNotes.Text), "", txtNotes.Text)          '(3)Notes
-            ' Val reads the leading number, so the unit suffix the boxes carry ("120ft") is
-            ' dropped. CInt then rounds a decimal entry to even, so 12.5 becomes 12.
-            inpString &= "[[" & If(IsDBNull(txtDistBL.Text) Or txtDistBL.Text = "", "0", CStr(CInt(Val(txtDistBL.Text)))) '(4)Distance to Baseline
-            inpString &= "[[" & If(IsDBNull(txtMCharge) Or txtMCharge.Text = "", "0", CStr(CInt(Val(txtMCharge.Text))))                '(5)Main Charge
-            STW.Write(inpString + vbNewLine)
+                inpString = ""
+                ' Fields are joined by "[[", so text containing "[[" shifts the fields that follow
+                ' when the line is split.
+                inpString = IIf(IsDBNull(txtCompany.Text), "NoCompany", txtCompany.Text)                '(0)Company
+                inpString &= "[[" & IIf(IsDBNull(txtLocation.Text), "NoLocation", txtLocation.Text)            '(1)Location
+                inpString &= "[[" & IIf(IsDBNull(txtOperator.Text), "", txtOperator.Text)    '(2)Operator
+                inpString &= "[[" & IIf(IsDBNull(txtNotes.Text), "", txtNotes.Text)          '(3)Notes
+                ' Val reads the leading number, so the unit suffix the boxes carry ("120ft") is
+                ' dropped. CInt then rounds a decimal entry to even, so 12.5 becomes 12.
+                inpString &= "[[" & If(IsDBNull(txtDistBL.Text) Or txtDistBL.Text = "", "0", CStr(CInt(Val(txtDistBL.Text)))) '(4)Distance to Baseline
+                inpString &= "[[" & If(IsDBNull(txtMCharge) Or txtMCharge.Text = "", "0", CStr(CInt(Val(txtMCharge.Text))))                '(5)Main Charge
+                STW.Write(inpString + vbNewLine)
             Finally
-            STW.Close()
+                STW.Close()
             End Try
 
             MsgBox("Done.", MsgBoxStyle.OkOnly, "Header Added")

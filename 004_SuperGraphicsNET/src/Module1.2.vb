@@ -276,261 +276,261 @@ If_True_Then_GoodEvent:
                 EdB = Format(Log10(EAmb / 0.0000002F) * 20, "###.0")
             End If
 
-                ' A peak is counts / half-scale × (ESST / SAMP / 100), scaled by DUConv for
-                ' velocity. For example, 1024 counts at 12 bits with ESST 1024 and SAMP 2 gives
-                ' 0.5 × 5.12 = 2.56.
-                ELPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 496) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 497))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
-                ETPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 520) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 521))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
-                EVPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 508) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 509))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
+            ' A peak is counts / half-scale × (ESST / SAMP / 100), scaled by DUConv for
+            ' velocity. For example, 1024 counts at 12 bits with ESST 1024 and SAMP 2 gives
+            ' 0.5 × 5.12 = 2.56.
+            ELPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 496) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 497))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
+            ETPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 520) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 521))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
+            EVPPV = Format((Convert.ToUInt16((FromNSB(StartHere + 508) * CInt((256 ^ 1))) + Convert.ToUInt16(FromNSB(StartHere + 509))) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv), "0.0###")
 
-                EAmb = Format(EAmb, "0.####")
-                EAPPV = Format(EAPPV, "0.######")
+            EAmb = Format(EAmb, "0.####")
+            EAPPV = Format(EAPPV, "0.######")
 
-                ' triaxial GPS information (if present)
-                'changes 5/2019
-                If Not SumOnly Then
-                    If NSType = "NS8" Then
+            ' triaxial GPS information (if present)
+            'changes 5/2019
+            If Not SumOnly Then
+                If NSType = "NS8" Then
 
-                        Dim GPSSpot As Single
-                        GPSSpot = 2.3
+                    Dim GPSSpot As Single
+                    GPSSpot = 2.3
 
-                        EGPS.GPSLink = ""
-                        'Assuming an 8100, the firmware must be 2.3 in order to have the GPS INFO, else all 255
-                        If Val(FirmEvent) >= GPSSpot Then
-                            EGPS.LatDeg = TmpByte(StartHere + 630)
-                            EGPS.LatMin = TmpByte(StartHere + 631)
-                            ' Fractional minutes are stored in 1/10000 units and converted to
-                            ' seconds. For example, 5000 gives 0.5 min, which is 30 s.
-                            EGPS.LatSec = ((TmpByte(StartHere + 632) * CInt((256 ^ 1)) + TmpByte(StartHere + 633)) / 10000) * 60
+                    EGPS.GPSLink = ""
+                    'Assuming an 8100, the firmware must be 2.3 in order to have the GPS INFO, else all 255
+                    If Val(FirmEvent) >= GPSSpot Then
+                        EGPS.LatDeg = TmpByte(StartHere + 630)
+                        EGPS.LatMin = TmpByte(StartHere + 631)
+                        ' Fractional minutes are stored in 1/10000 units and converted to
+                        ' seconds. For example, 5000 gives 0.5 min, which is 30 s.
+                        EGPS.LatSec = ((TmpByte(StartHere + 632) * CInt((256 ^ 1)) + TmpByte(StartHere + 633)) / 10000) * 60
 
-                            Dim Latitude As Single
-                            Latitude = Format(EGPS.LatDeg + (EGPS.LatMin / 60) + (EGPS.LatSec / 3600), "#0.0######")
+                        Dim Latitude As Single
+                        Latitude = Format(EGPS.LatDeg + (EGPS.LatMin / 60) + (EGPS.LatSec / 3600), "#0.0######")
 
-                            EGPS.LongDeg = TmpByte(StartHere + 634)
-                            EGPS.LongMin = TmpByte(StartHere + 635)
-                            EGPS.LongSec = ((TmpByte(StartHere + 636) * CInt((256 ^ 1)) + TmpByte(StartHere + 637)) / 10000) * 60
+                        EGPS.LongDeg = TmpByte(StartHere + 634)
+                        EGPS.LongMin = TmpByte(StartHere + 635)
+                        EGPS.LongSec = ((TmpByte(StartHere + 636) * CInt((256 ^ 1)) + TmpByte(StartHere + 637)) / 10000) * 60
 
-                            Dim Longitude As Single
-                            Longitude = Format(EGPS.LongDeg + (EGPS.LongMin / 60) + (EGPS.LongSec / 3600), "#0.0######")
+                        Dim Longitude As Single
+                        Longitude = Format(EGPS.LongDeg + (EGPS.LongMin / 60) + (EGPS.LongSec / 3600), "#0.0######")
 
-                            EGPS.NS = TmpByte(StartHere + 638)
-                            EGPS.EW = TmpByte(StartHere + 639)
-                            EGPS.UTCHour = TmpByte(StartHere + 640)
-                            EGPS.UTCMin = TmpByte(StartHere + 641)
-                            EGPS.UTCSec = TmpByte(StartHere + 642)
-                            EGPS.ValidLoc = TmpByte(StartHere + 643)
-                            EGPS.LocMon = TmpByte(StartHere + 644)
-                            EGPS.Fix = TmpByte(StartHere + 645)
-                            EGPS.Altitude = TmpByte(StartHere + 646) * CInt((256 ^ 1)) + TmpByte(StartHere + 647)
-                            EGPS.UTCYear = TmpByte(StartHere + 648) * CInt((256 ^ 1)) + TmpByte(StartHere + 649)
-                            EGPS.UTCMonth = TmpByte(StartHere + 650)
-                            EGPS.UTCDay = TmpByte(StartHere + 651)
+                        EGPS.NS = TmpByte(StartHere + 638)
+                        EGPS.EW = TmpByte(StartHere + 639)
+                        EGPS.UTCHour = TmpByte(StartHere + 640)
+                        EGPS.UTCMin = TmpByte(StartHere + 641)
+                        EGPS.UTCSec = TmpByte(StartHere + 642)
+                        EGPS.ValidLoc = TmpByte(StartHere + 643)
+                        EGPS.LocMon = TmpByte(StartHere + 644)
+                        EGPS.Fix = TmpByte(StartHere + 645)
+                        EGPS.Altitude = TmpByte(StartHere + 646) * CInt((256 ^ 1)) + TmpByte(StartHere + 647)
+                        EGPS.UTCYear = TmpByte(StartHere + 648) * CInt((256 ^ 1)) + TmpByte(StartHere + 649)
+                        EGPS.UTCMonth = TmpByte(StartHere + 650)
+                        EGPS.UTCDay = TmpByte(StartHere + 651)
 
-                            Try
-                                Dim LSeconds As Double
-                                Dim LFractional As String
+                        Try
+                            Dim LSeconds As Double
+                            Dim LFractional As String
 
-                                LSeconds = Convert.ToUInt16(TmpByte(StartHere + 472)) * CInt((2 ^ 24)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 473)) * CInt((2 ^ 16)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 474)) * CInt((2 ^ 8)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 475))
+                            LSeconds = Convert.ToUInt16(TmpByte(StartHere + 472)) * CInt((2 ^ 24)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 473)) * CInt((2 ^ 16)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 474)) * CInt((2 ^ 8)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 475))
 
-                                ' The fraction field is read only when flag byte 451 is 1.
-                                ' Otherwise it is six zeros.
-                                If Convert.ToUInt16(TmpByte(StartHere + 451)) = 1 Then
-                                    LFractional = Convert.ToUInt16(TmpByte(StartHere + 476)) * CInt((2 ^ 24)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 477)) * CInt((2 ^ 16)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 478)) * CInt((2 ^ 8)) + _
-                                                    Convert.ToUInt16(TmpByte(StartHere + 479))
-                                Else
-                                    LFractional = "000000"
-                                End If
-
-                                Dim offset As Byte
-                                offset = TmpByte(StartHere + 419)
-                                ' The offset byte is signed whole hours, so 255 gives −1.
-                                EGPS.UTCOffset = IIf(offset < 128, offset, offset - 256)
-
-                                ' The trigger time is Unix seconds from 1970 shifted by the local
-                                ' hour offset. Any failure falls back to the epoch with a zero
-                                ' offset.
-                                Dim EpochTime As New DateTime(1970, 1, 1, 0, 0, 0)
-                                EpochTime = EpochTime.AddSeconds(LSeconds)
-                                EpochTime = EpochTime.AddHours(EGPS.UTCOffset)
-                                EGPS.EpochTrigger = EpochTime
-                                EGPS.Fractional = LFractional.PadLeft(6, "0")
-                            Catch
-                                EGPS.EpochTrigger = New DateTime(1970, 1, 1, 0, 0, 0)
-                                EGPS.UTCOffset = 0
-                                EGPS.Fractional = 0
-                            End Try
-
-                            ' Zero degrees in either coordinate is treated as no position, and no
-                            ' link is built.
-                            If EGPS.LatDeg = 0 Or EGPS.LongDeg = 0 Then
-                                EGPS.GPSLink = ""
-                                EGPS.GPSPrint = ""
+                            ' The fraction field is read only when flag byte 451 is 1.
+                            ' Otherwise it is six zeros.
+                            If Convert.ToUInt16(TmpByte(StartHere + 451)) = 1 Then
+                                LFractional = Convert.ToUInt16(TmpByte(StartHere + 476)) * CInt((2 ^ 24)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 477)) * CInt((2 ^ 16)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 478)) * CInt((2 ^ 8)) + _
+                                                Convert.ToUInt16(TmpByte(StartHere + 479))
                             Else
-                                Dim NegativeLat As Single
-                                Dim NegativeLon As Single
-                                Dim LatStr As String
-                                Dim LonStr As String
-                                ' 0x4E is 'N' and 0x57 is 'W'. Any other byte counts as S or E.
-                                If EGPS.NS = &H4E Then  'N
-                                    NegativeLat = 1.0
-                                    LatStr = "N"
-                                Else
-                                    NegativeLat = -1.0
-                                    LatStr = "S"
-                                End If
-
-                                If EGPS.EW = &H57 Then  'W
-                                    NegativeLon = -1.0
-                                    LonStr = "W"
-                                Else
-                                    NegativeLon = 1.0
-                                    LonStr = "E"
-                                End If
-
-                                EGPS.GPSLink = "https://www.google.com/search?q=" & LatStr & Latitude & " " & LonStr & Longitude
+                                LFractional = "000000"
                             End If
-                        Else
+
+                            Dim offset As Byte
+                            offset = TmpByte(StartHere + 419)
+                            ' The offset byte is signed whole hours, so 255 gives −1.
+                            EGPS.UTCOffset = IIf(offset < 128, offset, offset - 256)
+
+                            ' The trigger time is Unix seconds from 1970 shifted by the local
+                            ' hour offset. Any failure falls back to the epoch with a zero
+                            ' offset.
+                            Dim EpochTime As New DateTime(1970, 1, 1, 0, 0, 0)
+                            EpochTime = EpochTime.AddSeconds(LSeconds)
+                            EpochTime = EpochTime.AddHours(EGPS.UTCOffset)
+                            EGPS.EpochTrigger = EpochTime
+                            EGPS.Fractional = LFractional.PadLeft(6, "0")
+                        Catch
+                            EGPS.EpochTrigger = New DateTime(1970, 1, 1, 0, 0, 0)
+                            EGPS.UTCOffset = 0
+                            EGPS.Fractional = 0
+                        End Try
+
+                        ' Zero degrees in either coordinate is treated as no position, and no
+                        ' link is built.
+                        If EGPS.LatDeg = 0 Or EGPS.LongDeg = 0 Then
                             EGPS.GPSLink = ""
                             EGPS.GPSPrint = ""
-                            EGPS.LatDeg = 0
-                            EGPS.LatMin = 0
-                            EGPS.LatSec = 0
-                            EGPS.LongDeg = 0
-                            EGPS.LongMin = 0
-                            EGPS.LongSec = 0
-                            EGPS.NS = 0
-                            EGPS.EW = 0
-                            EGPS.UTCHour = 0
-                            EGPS.UTCMin = 0
-                            EGPS.UTCSec = 0
-                            EGPS.ValidLoc = 0
-                            EGPS.LocMon = 0
-                            EGPS.Fix = 0
-                            EGPS.Altitude = 0
-                            EGPS.UTCYear = 0
-                            EGPS.UTCMonth = 0
-                            EGPS.UTCDay = 0
+                        Else
+                            Dim NegativeLat As Single
+                            Dim NegativeLon As Single
+                            Dim LatStr As String
+                            Dim LonStr As String
+                            ' 0x4E is 'N' and 0x57 is 'W'. Any other byte counts as S or E.
+                            If EGPS.NS = &H4E Then  'N
+                                NegativeLat = 1.0
+                                LatStr = "N"
+                            Else
+                                NegativeLat = -1.0
+                                LatStr = "S"
+                            End If
+
+                            If EGPS.EW = &H57 Then  'W
+                                NegativeLon = -1.0
+                                LonStr = "W"
+                            Else
+                                NegativeLon = 1.0
+                                LonStr = "E"
+                            End If
+
+                            EGPS.GPSLink = "https://www.google.com/search?q=" & LatStr & Latitude & " " & LonStr & Longitude
                         End If
+                    Else
+                        EGPS.GPSLink = ""
+                        EGPS.GPSPrint = ""
+                        EGPS.LatDeg = 0
+                        EGPS.LatMin = 0
+                        EGPS.LatSec = 0
+                        EGPS.LongDeg = 0
+                        EGPS.LongMin = 0
+                        EGPS.LongSec = 0
+                        EGPS.NS = 0
+                        EGPS.EW = 0
+                        EGPS.UTCHour = 0
+                        EGPS.UTCMin = 0
+                        EGPS.UTCSec = 0
+                        EGPS.ValidLoc = 0
+                        EGPS.LocMon = 0
+                        EGPS.Fix = 0
+                        EGPS.Altitude = 0
+                        EGPS.UTCYear = 0
+                        EGPS.UTCMonth = 0
+                        EGPS.UTCDay = 0
                     End If
                 End If
-                ' end of GPS information, changes need to be done in the multi position in
-                ' getpda and getevent in file map
+            End If
+            ' end of GPS information, changes need to be done in the multi position in
+            ' getpda and getevent in file map
 
-                NSMode = Hex(FromNSB(StartHere + 690)).PadLeft(2, "0")
+            NSMode = Hex(FromNSB(StartHere + 690)).PadLeft(2, "0")
 
-                If NSType = "NS8" Then
-                    ' Mode 0C is a combined event. The submode picks which pair of start/end words
-                    ' is used, and the combo button appears only when the stored count is above
-                    ' zero.
-                    If NSMode = "0C" Then
-                        NSSubMode = Hex(FromNSB(StartHere + 691)).PadLeft(2, "0")
-                        If NSSubMode = "0B" Then
-                            ComboWaveEvents = TmpByte(StartHere + 438) * CInt((256 ^ 1)) + TmpByte(StartHere + 439)
-                            If ComboWaveEvents > 0 Then
-                                Form1.btnCombo.Visible = True
-                                ComboStart = TmpByte(StartHere + 464) * CInt((256 ^ 1)) + TmpByte(StartHere + 465)
-                                ComboEnd = TmpByte(StartHere + 466) * CInt((256 ^ 1)) + TmpByte(StartHere + 467)
-                            End If
+            If NSType = "NS8" Then
+                ' Mode 0C is a combined event. The submode picks which pair of start/end words
+                ' is used, and the combo button appears only when the stored count is above
+                ' zero.
+                If NSMode = "0C" Then
+                    NSSubMode = Hex(FromNSB(StartHere + 691)).PadLeft(2, "0")
+                    If NSSubMode = "0B" Then
+                        ComboWaveEvents = TmpByte(StartHere + 438) * CInt((256 ^ 1)) + TmpByte(StartHere + 439)
+                        If ComboWaveEvents > 0 Then
+                            Form1.btnCombo.Visible = True
+                            ComboStart = TmpByte(StartHere + 464) * CInt((256 ^ 1)) + TmpByte(StartHere + 465)
+                            ComboEnd = TmpByte(StartHere + 466) * CInt((256 ^ 1)) + TmpByte(StartHere + 467)
                         End If
-                        If NSSubMode = "0A" Then
-                            ComboWaveEvents = TmpByte(StartHere + 438) * CInt((256 ^ 1)) + TmpByte(StartHere + 439)
-                            If ComboWaveEvents > 0 Then
-                                Form1.btnCombo.Visible = True
-                                ComboStart = TmpByte(StartHere + 468) * CInt((256 ^ 1)) + TmpByte(StartHere + 469)
-                                ComboEnd = TmpByte(StartHere + 470) * CInt((256 ^ 1)) + TmpByte(StartHere + 471)
-                            End If
-                        End If
-                        ' Mode and submode are swapped so that later code sees the combined
-                        ' event's submode ("0A" or "0B") as NSMode and loads wave or bar data to
-                        ' match.
-                        Dim SwapS As String
-                        SwapS = NSMode
-                        NSMode = NSSubMode
-                        NSSubMode = SwapS
-                    Else
-                        NSSubMode = "00"
                     End If
+                    If NSSubMode = "0A" Then
+                        ComboWaveEvents = TmpByte(StartHere + 438) * CInt((256 ^ 1)) + TmpByte(StartHere + 439)
+                        If ComboWaveEvents > 0 Then
+                            Form1.btnCombo.Visible = True
+                            ComboStart = TmpByte(StartHere + 468) * CInt((256 ^ 1)) + TmpByte(StartHere + 469)
+                            ComboEnd = TmpByte(StartHere + 470) * CInt((256 ^ 1)) + TmpByte(StartHere + 471)
+                        End If
+                    End If
+                    ' Mode and submode are swapped so that later code sees the combined
+                    ' event's submode ("0A" or "0B") as NSMode and loads wave or bar data to
+                    ' match.
+                    Dim SwapS As String
+                    SwapS = NSMode
+                    NSMode = NSSubMode
+                    NSSubMode = SwapS
                 Else
                     NSSubMode = "00"
                 End If
+            Else
+                NSSubMode = "00"
+            End If
 
-                ' For mode 0D, the vector sum is rebuilt from the three component peaks. Otherwise
-                ' it is the square root of the stored sum of squares, scaled like a peak.
-                If NSMode = "0D" Then
-                    PKVS = Format(Sqrt((ELPPV ^ 2) + (ETPPV ^ 2) + (EVPPV ^ 2)), "0.0#")
-                Else
-                    PKVS = Format(((Sqrt(CvtToDec2(StartHere + 544, StartHere + 547)) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv)), "0.0#")
-                End If
+            ' For mode 0D, the vector sum is rebuilt from the three component peaks. Otherwise
+            ' it is the square root of the stored sum of squares, scaled like a peak.
+            If NSMode = "0D" Then
+                PKVS = Format(Sqrt((ELPPV ^ 2) + (ETPPV ^ 2) + (EVPPV ^ 2)), "0.0#")
+            Else
+                PKVS = Format(((Sqrt(CvtToDec2(StartHere + 544, StartHere + 547)) / ((2 ^ GraphBits) / 2)) * ((ESST / SAMP) / 100) * IIf(DisplayG = "", 1, DUConv)), "0.0#")
+            End If
 
-                ' calculate probable highest vector sum
-                If ELPPV >= ETPPV And ELPPV >= EVPPV Then
-                    EPPV = ELPPV
-                End If
-                If ETPPV >= ELPPV And ETPPV >= EVPPV Then
-                    EPPV = ETPPV
-                End If
-                If EVPPV >= ELPPV And EVPPV >= ETPPV Then
-                    EPPV = EVPPV
-                End If
+            ' calculate probable highest vector sum
+            If ELPPV >= ETPPV And ELPPV >= EVPPV Then
+                EPPV = ELPPV
+            End If
+            If ETPPV >= ELPPV And ETPPV >= EVPPV Then
+                EPPV = ETPPV
+            End If
+            If EVPPV >= ELPPV And EVPPV >= ETPPV Then
+                EPPV = EVPPV
+            End If
 
-                Dim LoHi As Integer
-                If NSMode = "0D" Then
-                    LoHi = 2
-                Else
-                    LoHi = 1
-                End If
+            Dim LoHi As Integer
+            If NSMode = "0D" Then
+                LoHi = 2
+            Else
+                LoHi = 1
+            End If
 
-                Dim PixGraphs As Single
-                Dim PoundsPerGraphMark As Single
-                Dim WholePeakSmall As Single
-                Dim RawGraphs As Single
-                Dim RawWayt As Single
+            Dim PixGraphs As Single
+            Dim PoundsPerGraphMark As Single
+            Dim WholePeakSmall As Single
+            Dim RawGraphs As Single
+            Dim RawWayt As Single
 
-                PixGraphs = (10.24 * DUConv)
-                PoundsPerGraphMark = (0.08 / (10.24 / ((ESST / SAMP) / 100))) * DUConv 'change up change dn guys
+            PixGraphs = (10.24 * DUConv)
+            PoundsPerGraphMark = (0.08 / (10.24 / ((ESST / SAMP) / 100))) * DUConv 'change up change dn guys
 
-                WholePeakSmall = PoundsPerGraphMark
-                ' The scale doubles from one graph mark until it holds the peak. LoHi of 2 halves
-                ' the peak for mode 0D. SH is the half-scale count over the raw counts of the
-                ' chosen scale.
-                Do While (EPPV / LoHi) > WholePeakSmall
-                    WholePeakSmall = WholePeakSmall * 2
-                Loop
-                RawGraphs = WholePeakSmall * ((2 ^ GraphBits) / 2) / ((ESST / SAMP) / 100) / DUConv
-                RawWayt = ((2 ^ GraphBits) / 2)
-                SH = RawWayt / RawGraphs
+            WholePeakSmall = PoundsPerGraphMark
+            ' The scale doubles from one graph mark until it holds the peak. LoHi of 2 halves
+            ' the peak for mode 0D. SH is the half-scale count over the raw counts of the
+            ' chosen scale.
+            Do While (EPPV / LoHi) > WholePeakSmall
+                WholePeakSmall = WholePeakSmall * 2
+            Loop
+            RawGraphs = WholePeakSmall * ((2 ^ GraphBits) / 2) / ((ESST / SAMP) / 100) / DUConv
+            RawWayt = ((2 ^ GraphBits) / 2)
+            SH = RawWayt / RawGraphs
 
-                Dim Bottom As Integer
-                Dim Top As Integer
-                Dim TDBInc As Single
-                Dim ASHWayt As Single
-                Dim ASHGraphs As Single
-                Dim DBMark As Single
-                Dim TWayt As Single
-                Dim TGraphs As Single
-                Dim SHTop As Single
+            Dim Bottom As Integer
+            Dim Top As Integer
+            Dim TDBInc As Single
+            Dim ASHWayt As Single
+            Dim ASHGraphs As Single
+            Dim DBMark As Single
+            Dim TWayt As Single
+            Dim TGraphs As Single
+            Dim SHTop As Single
 
-                Bottom = 110
-                Top = 161
-                ' The dB grid runs from 110 to 161 in six steps of 8.5. DBMark is the first mark
-                ' at or above EdB, so 125 dB lands on 127, and ASH fits that pressure to half
-                ' scale.
-                TDBInc = (Top - Bottom) / 6
-                DBMark = Bottom
-                ASH = 1
-                Do While EdB > DBMark
-                    DBMark = DBMark + TDBInc
-                Loop
-                ASHWayt = Format(10 ^ (Val(DBMark) / 20) * 0.0000002, "#.0###")
-                ASHGraphs = ASHWayt / (EAST / ((2 ^ GraphBits) / 2))
-                TWayt = EAmb / (EAST / ((2 ^ GraphBits) / 2))
-                SHTop = ((2 ^ GraphBits) / 2)
-                ASH = SHTop / ASHGraphs
+            Bottom = 110
+            Top = 161
+            ' The dB grid runs from 110 to 161 in six steps of 8.5. DBMark is the first mark
+            ' at or above EdB, so 125 dB lands on 127, and ASH fits that pressure to half
+            ' scale.
+            TDBInc = (Top - Bottom) / 6
+            DBMark = Bottom
+            ASH = 1
+            Do While EdB > DBMark
+                DBMark = DBMark + TDBInc
+            Loop
+            ASHWayt = Format(10 ^ (Val(DBMark) / 20) * 0.0000002, "#.0###")
+            ASHGraphs = ASHWayt / (EAST / ((2 ^ GraphBits) / 2))
+            TWayt = EAmb / (EAST / ((2 ^ GraphBits) / 2))
+            SHTop = ((2 ^ GraphBits) / 2)
+            ASH = SHTop / ASHGraphs
 
             ' display the other frequencies at closure if they exist
             EAHz = Format((Convert.ToUInt16(FromNSB(StartHere + 486)) * 256 + Convert.ToUInt16(FromNSB(StartHere + 487))) / 10, "0.0#")

@@ -136,100 +136,100 @@ Partial Public Class PrintFunctions2023
         ' File number 1 is reused, so each call overwrites the previous export.
         FileOpen(1, "c:\SUPERGRAPHICS2020\csvexp.txt", OpenMode.Output)
         Try
-        Dim BarSummaryCounter As Integer = 1
-        Dim RPCounter As Integer = 1
-        If sp > 0 Then
-            ' Sp becomes 0 when no further marker is found, which ends the loop.
-            Do While sp - 734 < EBarDL / 2 And sp <> 0
-                sp += 1
-                sp = Find_Starting_Point(Key, 4, sp)
-                If sp - 734 < EBarDL / 2 And sp <> 0 Then ' 714 was taken out and changed to 734
-                    ReDim Preserve BSummaryPeaks(2, RPCounter)
-                    Dim VPP As Single
-                    ' Fields sit at fixed offsets before each marker and are read high byte first.
-                    ' For example, bytes 01 2C give 300.
-                    VPP = FCN((sp - 200)) * 256 + FCN((sp - 199))
-                    ' The "###" format rounds the dB value to a whole number before it is stored.
-                    VPDP0 = Format(Math.Log10(VPP * (EAST / (2 ^ GraphBits / 2)) * 5000000) * 20, "###")
-                    ' Since 0.0000002 is 1/5000000, this turns the rounded dB value back into a
-                    ' linear value.
-                    VDC = Format((10 ^ (Val(VPDP0) / 20) * 0.0000002), "0.0000000")
-                    VPP = FCN((sp - 198)) * 256 + FCN((sp - 197))
+            Dim BarSummaryCounter As Integer = 1
+            Dim RPCounter As Integer = 1
+            If sp > 0 Then
+                ' Sp becomes 0 when no further marker is found, which ends the loop.
+                Do While sp - 734 < EBarDL / 2 And sp <> 0
+                    sp += 1
+                    sp = Find_Starting_Point(Key, 4, sp)
+                    If sp - 734 < EBarDL / 2 And sp <> 0 Then ' 714 was taken out and changed to 734
+                        ReDim Preserve BSummaryPeaks(2, RPCounter)
+                        Dim VPP As Single
+                        ' Fields sit at fixed offsets before each marker and are read high byte first.
+                        ' For example, bytes 01 2C give 300.
+                        VPP = FCN((sp - 200)) * 256 + FCN((sp - 199))
+                        ' The "###" format rounds the dB value to a whole number before it is stored.
+                        VPDP0 = Format(Math.Log10(VPP * (EAST / (2 ^ GraphBits / 2)) * 5000000) * 20, "###")
+                        ' Since 0.0000002 is 1/5000000, this turns the rounded dB value back into a
+                        ' linear value.
+                        VDC = Format((10 ^ (Val(VPDP0) / 20) * 0.0000002), "0.0000000")
+                        VPP = FCN((sp - 198)) * 256 + FCN((sp - 197))
 
 
-                    If Not VPP = 0 Then
-                        VB15 = Format((ESR / ((VPP) * 2 - 1)), "##0.0##")   'format to 3sig figures
-                    Else
-                        VB15 = 0
+                        If Not VPP = 0 Then
+                            VB15 = Format((ESR / ((VPP) * 2 - 1)), "##0.0##")   'format to 3sig figures
+                        Else
+                            VB15 = 0
+                        End If
+                        VPP = FCN((sp - 188)) * 256 + FCN((sp - 187))
+
+                        VPASE = VPP
+                        VPP = FCN((sp - 186)) * 256 + FCN((sp - 185))
+                        ' A zero raw value leaves ATSE, ART and ATT at the previous record's value.
+                        If Not VPP = 0 Then
+                            ATSE = VPP
+                        End If
+
+                        VPP = FCN((sp - 164)) * 256 + FCN((sp - 163))
+
+                        VPLT = VPP
+
+                        VPP = FCN((sp - 162)) * 256 + FCN((sp - 161))
+                        If Not VPP = 0 Then
+                            ART = VPP
+                        End If
+
+                        VPP = FCN((sp - 176)) * 256 + FCN((sp - 175))
+
+                        VPAT = VPP
+                        VPP = FCN((sp - 174)) * 256 + FCN((sp - 173))
+                        If Not VPP = 0 Then
+                            ATT = VPP
+                        End If
+
+
+                        VPP = FCN((sp - 140)) * 16777216L + FCN((sp - 139)) * 65536L + FCN((sp - 138)) * 256 + FCN((sp - 137))
+
+                        ALSE = Format(((Math.Sqrt(VPP)) / (2 ^ GraphBits / 2) * (ESST / SAMP / 100) * DUConv), "##0.0##")
+
+
+                        ' Each time is stored as three bytes, hour, minute and second, and is printed
+                        ' as hh:mm:ss.
+                        ET1 = (Format(FCN((sp - 131)), "00")) & ":" & (Format(FCN((sp - 130)), "00")) & ":" & (Format(FCN((sp - 129)), "00"))
+                        ET2 = (Format(FCN((sp - 119)), "00")) & ":" & (Format(FCN((sp - 118)), "00")) & ":" & (Format(FCN((sp - 117)), "00"))
+                        VC = (Format(FCN((sp - 107)), "00")) & ":" & (Format(FCN((sp - 106)), "00")) & ":" & (Format(FCN((sp - 105)), "00"))
+                        BB = (Format(FCN((sp - 95)), "00")) & ":" & (Format(FCN((sp - 94)), "00")) & ":" & (Format(FCN((sp - 93)), "00"))
+                        strtmp1 = TempTime.ToString("HH:mm:ss")
+                        BC += 1
+                        strdatapointer = "  "
+                        strdatapointer = RSet(Left(TempTime, InStr(TempTime, ":") - 1), 2)
+                        strdatapointer = Replace(strdatapointer, " ", "0")
+                        ' Record times start at EDate and step forward EBarSI minutes per record.
+                        TempTime = DateAdd("n", EBarSI, TempTime)
+                        BSummaryPeaks(0, RPCounter) = "L"
+                        BSummaryPeaks(1, RPCounter) = VPASE
+                        BSummaryPeaks(2, RPCounter) = ATSE
+                        RPCounter += 1
+                        ReDim Preserve BSummaryPeaks(2, RPCounter)
+                        BSummaryPeaks(0, RPCounter) = "T"
+                        BSummaryPeaks(1, RPCounter) = VPLT
+                        BSummaryPeaks(2, RPCounter) = ART
+                        RPCounter += 1
+                        ReDim Preserve BSummaryPeaks(2, RPCounter)
+                        BSummaryPeaks(0, RPCounter) = "V"
+                        BSummaryPeaks(1, RPCounter) = VPAT
+                        BSummaryPeaks(2, RPCounter) = ATT
+                        RPCounter += 1
+                        WriteLine(1, BarSummaryCounter, strtmp1, VPDP0, VDC, VB15, ET1, VPASE, ATSE, ET2, VPLT, ART, BB, VPAT, ATT, VC, ALSE)
+                        BarSummaryCounter += 1
+
+
                     End If
-                    VPP = FCN((sp - 188)) * 256 + FCN((sp - 187))
-
-                    VPASE = VPP
-                    VPP = FCN((sp - 186)) * 256 + FCN((sp - 185))
-                    ' A zero raw value leaves ATSE, ART and ATT at the previous record's value.
-                    If Not VPP = 0 Then
-                        ATSE = VPP
-                    End If
-
-                    VPP = FCN((sp - 164)) * 256 + FCN((sp - 163))
-
-                    VPLT = VPP
-
-                    VPP = FCN((sp - 162)) * 256 + FCN((sp - 161))
-                    If Not VPP = 0 Then
-                        ART = VPP
-                    End If
-
-                    VPP = FCN((sp - 176)) * 256 + FCN((sp - 175))
-
-                    VPAT = VPP
-                    VPP = FCN((sp - 174)) * 256 + FCN((sp - 173))
-                    If Not VPP = 0 Then
-                        ATT = VPP
-                    End If
-
-
-                    VPP = FCN((sp - 140)) * 16777216L + FCN((sp - 139)) * 65536L + FCN((sp - 138)) * 256 + FCN((sp - 137))
-
-                    ALSE = Format(((Math.Sqrt(VPP)) / (2 ^ GraphBits / 2) * (ESST / SAMP / 100) * DUConv), "##0.0##")
-
-
-                    ' Each time is stored as three bytes, hour, minute and second, and is printed
-                    ' as hh:mm:ss.
-                    ET1 = (Format(FCN((sp - 131)), "00")) & ":" & (Format(FCN((sp - 130)), "00")) & ":" & (Format(FCN((sp - 129)), "00"))
-                    ET2 = (Format(FCN((sp - 119)), "00")) & ":" & (Format(FCN((sp - 118)), "00")) & ":" & (Format(FCN((sp - 117)), "00"))
-                    VC = (Format(FCN((sp - 107)), "00")) & ":" & (Format(FCN((sp - 106)), "00")) & ":" & (Format(FCN((sp - 105)), "00"))
-                    BB = (Format(FCN((sp - 95)), "00")) & ":" & (Format(FCN((sp - 94)), "00")) & ":" & (Format(FCN((sp - 93)), "00"))
-                    strtmp1 = TempTime.ToString("HH:mm:ss")
-                    BC += 1
-                    strdatapointer = "  "
-                    strdatapointer = RSet(Left(TempTime, InStr(TempTime, ":") - 1), 2)
-                    strdatapointer = Replace(strdatapointer, " ", "0")
-                    ' Record times start at EDate and step forward EBarSI minutes per record.
-                    TempTime = DateAdd("n", EBarSI, TempTime)
-                    BSummaryPeaks(0, RPCounter) = "L"
-                    BSummaryPeaks(1, RPCounter) = VPASE
-                    BSummaryPeaks(2, RPCounter) = ATSE
-                    RPCounter += 1
-                    ReDim Preserve BSummaryPeaks(2, RPCounter)
-                    BSummaryPeaks(0, RPCounter) = "T"
-                    BSummaryPeaks(1, RPCounter) = VPLT
-                    BSummaryPeaks(2, RPCounter) = ART
-                    RPCounter += 1
-                    ReDim Preserve BSummaryPeaks(2, RPCounter)
-                    BSummaryPeaks(0, RPCounter) = "V"
-                    BSummaryPeaks(1, RPCounter) = VPAT
-                    BSummaryPeaks(2, RPCounter) = ATT
-                    RPCounter += 1
-                    WriteLine(1, BarSummaryCounter, strtmp1, VPDP0, VDC, VB15, ET1, VPASE, ATSE, ET2, VPLT, ART, BB, VPAT, ATT, VC, ALSE)
-                    BarSummaryCounter += 1
-
-
-                End If
-            Loop
-        End If
+                Loop
+            End If
         Finally
-        FileClose(1)
+            FileClose(1)
         End Try
         Return BSummaryPeaks
     End Function
