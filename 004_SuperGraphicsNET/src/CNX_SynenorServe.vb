@@ -146,7 +146,7 @@ Module CNX_SynenorServe
                     Dim icounter As Integer
                     Dim CurrDate As Date
                     Dim CurriHRelease As String
-                    Dim ReadPDFFile As System.IO.TextReader = _
+                    Dim ReadVersionList As System.IO.TextReader = _
     New System.IO.StreamReader(AppPath & "GetSGx2.TXT")
 
                     icounter = 0
@@ -160,8 +160,8 @@ Module CNX_SynenorServe
                             CurrDate = BuildUniversalDate(Application.ProductName.Substring(0, InStr(1, Application.ProductName, "(") - 1))
                             CurriHRelease = Application.ProductName.Substring(InStr(1, Application.ProductName, "("), InStr(1, Application.ProductName, ")") - InStr(1, Application.ProductName, "(") - 1)
                         End If
-                        Do While ReadPDFFile.Peek <> -1
-                            tline = ReadPDFFile.ReadLine()
+                        Do While ReadVersionList.Peek <> -1
+                            tline = ReadVersionList.ReadLine()
                             If tline <> vbNullString Then
                                 array_of_contents = Split(tline, "><")
                                 UpgradeS = False
@@ -201,11 +201,11 @@ Module CNX_SynenorServe
                             End If
                         Loop
                     Finally
-                        ReadPDFFile.Close()
+                        ReadVersionList.Close()
                     End Try
 
-                    ReadPDFFile.Close()
-                    ReadPDFFile = Nothing
+                    ReadVersionList.Close()
+                    ReadVersionList = Nothing
                     If NewVerAva And UpGradeAuto Or Not UpGradeAuto Then
                         prog3.Show()
                         Dim UDateV As String
