@@ -197,14 +197,14 @@ Partial Public Class PrintFunctions2023
         row2023.Cells(1).Value = ENotes
         grid20.Rows.Add()
         Dim GI As Integer = 0
-        Dim Crap As String
+        Dim Orientation As String
         ' Only columns 0 to 5 get a width. Landscape widths add up to 71.5% of PW, e.g. 786.5 of
         ' 1100.
         Do Until GI > 5
             ' The second character of _PrintSpec picks the layout. Any value other than "L" or "P"
             ' keeps the default column widths.
-            Crap = _PrintSpec.Substring(1, 1)
-            Select Case Crap
+            Orientation = _PrintSpec.Substring(1, 1)
+            Select Case Orientation
                 Case "L"
                     Select Case GI
                         Case 0
