@@ -40,7 +40,7 @@ Partial Public NotInheritable Class AboutBox1
     Private Sub btnManual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnManual.Click
         Dim FPath As String = ""
         Dim fPath2 As String = ""
-        Dim openTripzad As OpenFileDialog
+        Dim openManual As OpenFileDialog
         Dim err1 As Boolean = False
         Try
             ' The flag is saved before the PDF is opened, so the flashing stops even if opening
@@ -68,16 +68,16 @@ Partial Public NotInheritable Class AboutBox1
                   & vbNewLine & vbNewLine _
                   & "Please locate manual and try again." _
                   , MsgBoxStyle.Critical, "Error finding manual")
-                openTripzad = New OpenFileDialog
+                openManual = New OpenFileDialog
                 Dim dlgGet As String = ""
                 FPath = ""
-                openTripzad.InitialDirectory = fPath2
-                openTripzad.Filter = "SuperGraphics PDFs (SuperGraphics*.pdf)|SuperGraphics*.pdf|All PDFs (*.pdf)|*.pdf"
-                openTripzad.Title = "Locating SuperGraphics 2 Manual"
-                dlgGet = openTripzad.ShowDialog
+                openManual.InitialDirectory = fPath2
+                openManual.Filter = "SuperGraphics PDFs (SuperGraphics*.pdf)|SuperGraphics*.pdf|All PDFs (*.pdf)|*.pdf"
+                openManual.Title = "Locating SuperGraphics 2 Manual"
+                dlgGet = openManual.ShowDialog
                 err1 = False
                 If dlgGet = System.Windows.Forms.DialogResult.OK Then
-                    FPath = openTripzad.FileName
+                    FPath = openManual.FileName
                     err1 = True
                 End If
             End Try
