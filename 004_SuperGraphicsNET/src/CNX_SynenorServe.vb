@@ -204,7 +204,6 @@ Module CNX_SynenorServe
                         ReadVersionList.Close()
                     End Try
 
-                    ReadVersionList.Close()
                     ReadVersionList = Nothing
                     If NewVerAva And UpGradeAuto Or Not UpGradeAuto Then
                         prog3.Show()

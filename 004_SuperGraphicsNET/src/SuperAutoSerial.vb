@@ -506,7 +506,6 @@ Public Class SuperAutoSerial
             CheckCRC = False
             Dim BytesReceivedTotal As Integer = 0       '(Grand total of all buffer data read so far.)
             Dim BytesReceivedCount As Integer = 0       'Bytes received count (for each read of the buffer).
-            Dim OBStart As Integer = 0
             OK2GO = False
             If CRCProcess = 5 Then CheckCRC = True
             If CRCProcess = 1 Then
@@ -545,11 +544,10 @@ Public Class SuperAutoSerial
                                 For KK = SP + 6 To SP + 13 'To find out the output bytelength.
                                     DF = DF & Convert.ToChar(FromNSB(KK))
                                 Next
-                                ' The eight ASCII digits at SP+6 to SP+13 give the reply length,
-                                ' e.g. 00000042 gives OB = 42. Non-digits there throw out of
-                                ' NSCommMain.
-                                OB = Convert.ToUInt32(DF)
-                                OBStart = SP
+                                ' The eight ASCII digits at SP+6 to SP+13 give the reply length; OB
+                                ' adds SP to count from the buffer's start, so 00000042 gives SP + 42.
+                                ' Non-digits there throw out of NSCommMain.
+                                OB = SP + Convert.ToUInt32(DF)
                                 CheckCRC = True
                             End If
                         End If
@@ -590,7 +588,7 @@ Public Class SuperAutoSerial
                     Form1.txtLOCAL.Refresh()                                'Refresh text in display to enable viewing.
                 End If
             Loop Until _
-                    BytesReceivedTotal >= OBStart + OB _
+                    BytesReceivedTotal >= OB _
                     Or (Now > CO.AddSeconds(AllGraphs(_GraphIndex).CDelay)) _
                     Or OK2GO _
                 Or Not _COMPort.CDHolding
