@@ -54,8 +54,8 @@ Partial Public Class EncriptX
                 strchar = Mid$(workingstring, index, 1)
                 ascint = Asc(strchar)
                 ascint = ascint - rnd2
-                If ascint < 0 Then ascint = ascint + asccap
-                If ascint > asccap Then ascint = ascint - asccap
+                If ascint < 0 Then ascint = ascint + asccap + 1
+                If ascint > asccap Then ascint = ascint - asccap - 1
                 strchar = (Chr(ascint))
                 encDstring = encDstring & strchar
             Next index
@@ -79,8 +79,9 @@ Partial Public Class EncriptX
             Else
                 ascint = ascint - rnd2
             End If
-            If ascint < 0 Then ascint = ascint + asccap
-            If ascint > asccap Then ascint = ascint - asccap
+            ' Codes wrap over all 256 values, so 255 and 0 stay apart.
+            If ascint < 0 Then ascint = ascint + asccap + 1
+            If ascint > asccap Then ascint = ascint - asccap - 1
             strchar = (Chr(ascint))
             encryptedstring = encryptedstring & strchar
         Next index

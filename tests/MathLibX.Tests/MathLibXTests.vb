@@ -11,6 +11,11 @@ Public Class EncriptXTests
         Assert.False(enc.encrypt("other", wrong, False))
         Assert.True(enc.encrypt("secret", data, False))
         Assert.Equal("Peak 12.5 mm/s", data)
+        ' The highest code comes back as itself.
+        data = "Peak" & Chr(255) & Chr(0)
+        Assert.True(enc.encrypt("secret", data, True))
+        Assert.True(enc.encrypt("secret", data, False))
+        Assert.Equal("Peak" & Chr(255) & Chr(0), data)
     End Sub
 End Class
 
