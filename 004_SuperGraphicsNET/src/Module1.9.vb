@@ -54,8 +54,9 @@ Partial Module Module1
                 'check for data - move table directly after diskdata recorded and SN,comp,loc,ope,notes
                 Dim pos As Integer
                 ' Scans for the byte pair A5 5A. Only its position is used: a match at 0 or 1
-                ' selects the shorter header layout here and the distance offset further down.
-                For pos = 0 To sizeindex
+                ' selects the shorter header layout here and the distance offset further down. A
+                ' file without the pair ends the scan at sizeindex.
+                For pos = 0 To sizeindex - 1
                     If Hex(bArray(pos)) & Hex(bArray(pos + 1)) = "A55A" Then Exit For
                 Next
                 Dim end_header As Integer
@@ -262,7 +263,7 @@ Partial Module Module1
 
         ' Bytes before the offset found here are left out of the saved file.
         Dim startoffset As Integer = Find_Starting_Point_NS5(strOut, 1, BufferData)
-        Dim Data_To_write(BufferData.length - startoffset) As Byte
+        Dim Data_To_write(BufferData.length - startoffset - 1) As Byte
 
         Array.Copy(BufferData, startoffset, Data_To_write, 0, (BufferData.length - startoffset))
         Dim foutput As New FileStream(Filename, FileMode.OpenOrCreate, FileAccess.Write)

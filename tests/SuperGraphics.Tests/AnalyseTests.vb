@@ -161,9 +161,17 @@ Public Class AnalyseTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SavingAHeaderWritesItIntoACopyOfTheEventThatTheListShows()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub SavingAHeaderWritesItIntoACopyOfTheEventThatTheListShows(ByVal WithA55A As Boolean)
         EventFiles.WriteNS8Wave(Path.Combine(Folder, "W8.NS8"))
+        If Not WithA55A Then
+            ' The event without its A5 5A pair (bytes 54 and 55).
+            Dim b() As Byte = File.ReadAllBytes(Path.Combine(Folder, "W8.NS8"))
+            b(54) = 0 : b(55) = 0
+            File.WriteAllBytes(Path.Combine(Folder, "W8.NS8"), b)
+        End If
         Using f = StartForm1()
             Analyse(f, "W8.NS8", f.mnuHeader, Sub(a)
                                                   a.txtCompany.Text = "Acme Quarry"
