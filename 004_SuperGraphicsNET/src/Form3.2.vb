@@ -247,10 +247,11 @@ Partial Public Class Form3
                     End If
                 Loop Until TestLine = "~0,0/0,0/0,0]"
             Next
-            ' When the last name tried gives no points, a single (1,0) pair is plotted under that
-            ' key name and the message is shown.
+            ' When the last name tried gives no points, a single pair at 1 Hz on the foot of the
+            ' logarithmic Y axis (0.01, times DUConv) is plotted under that key name and the
+            ' message is shown.
             If LineYN = False Then
-                PArray.AddRange(New Byte() {1, 0})
+                PArray.AddRange(New String() {"1", "0.01"})
                 Plot_Standard_Line_Setup(TestName, PArray)
                 MsgBox("Your frequency plot standard is corrupted = " & TestName & vbNewLine & vbNewLine _
                        & "Options to restore:" & vbNewLine & vbNewLine _
@@ -301,8 +302,8 @@ Partial Public Class Form3
         If e.Button = MouseButtons.Right Then
             Dim HLItem As Integer = ListBox1.IndexFromPoint(New Point(e.X, e.Y))
             ' A right click copies the item under the pointer into row 0, the "Standards" caption
-            ' row.
-            ListBox1.Items.Item(0) = ListBox1.Items.Item(HLItem)
+            ' row. A click below the last item is on no item and copies nothing.
+            If HLItem <> ListBox.NoMatches Then ListBox1.Items.Item(0) = ListBox1.Items.Item(HLItem)
         Else
             ListBox1.Items.Item(0) = "Standards"
         End If

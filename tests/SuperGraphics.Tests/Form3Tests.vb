@@ -183,6 +183,10 @@ Public Class Form3Tests
                                  c.DataGridView1.Rows.Add("50", "")
                                  c.SaveLine.PerformClick()
                              End Using
+                             ' A right click below the last item copies nothing into row 0.
+                             Dim Caption As Object = c.ListBox1.Items(0)
+                             Mouse(c.ListBox1, "OnMouseDown", MouseButtons.Right, New Point(5, c.ListBox1.GetItemRectangle(c.ListBox1.Items.Count - 1).Bottom + 5))
+                             Assert.Equal(Caption, c.ListBox1.Items(0))
                              c.ListBox1.SetSelected(1, True)
                              Mouse(c.ListBox1, "OnMouseUp", MouseButtons.Left, c.ListBox1.GetItemRectangle(1).Location + New Size(5, 5))
                              Assert.Equal({"TestStd-Line1", "TestStd-Line2"}, c.Chart1.Series.Select(Function(s) s.Name))
