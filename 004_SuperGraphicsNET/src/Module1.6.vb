@@ -113,11 +113,12 @@ Partial Module Module1
                     Dim SummaryFile As System.IO.FileStream
                     Dim synenorChk As Integer
                     ' A result of 0 means the temporary copy is read from then on. FileToUse is not
-                    ' declared here, so the new path stays set after this call returns.
+                    ' declared here, so the new path stays set after this call returns. Any result
+                    ' but 0 or 1 leaves nothing to read, and the file keeps only its headings.
                     synenorChk = synenor_ReadSynenorCreateTmp(FileToUse, "C:\supergraphics2020\SUPERFILE.TMP")
                     synenor_ClearStructures()
                     If synenorChk = 0 Then FileToUse = "C:\SUPERGRAPHICS2020\SUPERFILE.TMP"
-                    If synenorChk = 0 Or synenorChk = 1 Then SummaryFile = New System.IO.FileStream(FileToUse, IO.FileMode.Open, IO.FileAccess.Read)  'We open it again, to re-read the file.
+                    If synenorChk = 0 Or synenorChk = 1 Then SummaryFile = New System.IO.FileStream(FileToUse, IO.FileMode.Open, IO.FileAccess.Read) Else GoTo Over 'We open it again, to re-read the file.
                     Dim fileContent As String = ""
                     ' The open file's length: under Mono, FileLen takes no backslash path.
                     Dim fileLength As Integer = SummaryFile.Length

@@ -122,6 +122,18 @@ Partial Public Class PrintFunctions2023
         End If
         'draw line for Top Row, 4 lines across
         For K = 1 To 4
+            ' The labels follow the scale PlotDataL gives the plot below: the span of its spectrum
+            ' over bins 0 to TOP - 1 (100 when 0.01 or less) on the top row, falling by a fifth a
+            ' row to 0 on the bottom row.
+            Dim Spectrum() As Double = Choose(K, WaveLFFT, WaveTFFT, WaveVFFT, WaveAFFT)
+            Dim Bins As Integer = Choose(K, TOPArrayL, TOPArrayT, TOPArrayV, TOPArrayA)
+            Dim SpanY As Double = Spectrum.Take(Bins).Max - Spectrum.Take(Bins).Min
+            If SpanY <= 0.01 Then SpanY = 100
+            For D As Integer = 0 To 4
+                LabelArrayB(D) = SpanY * (5 - D) / 5
+            Next
+            LabelArrayB(8) = 0
+            LabelArrayA = LabelArrayB
             ' The literal 0.12 here must stay equal to PlotSpaceY, or the axis drifts from its
             ' grid.
             page.Canvas.DrawLine(BA, col1X, PH * (DataY + 0.12 * (K - 1)), col1X, PH * (DataY + PlotSpaceY * (K - 1) + LineSpace * 5))

@@ -77,6 +77,23 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub ABarSummaryWhoseCopyCannotBeWrittenKeepsItsHeadingsAlone()
+        EventFiles.WriteNS8Bar(Path.Combine(Folder, "B.NS8"))
+        ' A folder where the copy that the summary rows are read from would go.
+        Directory.CreateDirectory("C:/SUPERGRAPHICS2020/SUPERFILE.TMP")
+        Using f = StartForm1()
+            Tick(f, "B.NS8")
+            Dim box = Answer(langRM.GetString("EN1084") & "/" & langRM.GetString("EN1187") & "/" & langRM.GetString("EN1122"), "")
+            f.mnuExportCSV.PerformClick()
+            Assert.True(box.Wait(30000))
+            Dim Lines = Rows("B.CSV", "")
+            Assert.Contains(Lines, Function(r) r(0).StartsWith(langRM.GetString("EN1131")))
+            Assert.DoesNotContain(Lines, Function(r) r.Length = 16 AndAlso IsNumeric(r(0)))
+            Assert.Equal(0, f.EventsList.CheckedItems.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SummaryReportNamesEachTickedEvent()
         EventFiles.WriteNS8Wave(Path.Combine(Folder, "A.NS8"), 3, "UNITA")
         EventFiles.WriteNS8Bar(Path.Combine(Folder, "B.NS8"), 4, "UNITB")
@@ -172,6 +189,13 @@ Public Class ReportTests
                     Dim Events = x.StandardOutput.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" (W) ")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray
                     Assert.Equal({"E.NS8", "F.NSZ"}, Events.Select(Function(r) r(3)).OrderBy(Function(n) n).ToArray)
                     Assert.All(Events, Sub(r) Assert.Equal({"1.0", "1.02"}, {r(4), r(8)}))
+                End Using
+            End If
+            If Kind = "F" And Portrait Then
+                ' The spectra are labelled up their Y axis, from 0 at the foot.
+                Using x = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Saved & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim Fft As String = x.StandardOutput.ReadToEnd().Split({"FAST FOURIER"}, StringSplitOptions.None)(1)
+                    Assert.Matches("Radial\s+([\d.]+\s+){5}0\s", Fft)
                 End Using
             End If
         End Using
