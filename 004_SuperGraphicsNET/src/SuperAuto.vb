@@ -340,8 +340,8 @@ Public Class SuperAuto
             OK2GO = False
             Solved = False
             ' On a hit, OK2GO becomes True. OK2GO is the class-wide flag, so every search
-            ' overwrites the caller's state. A miss leaves OK2GO False and sets StartPoint to 2,
-            ' not 0, so only OK2GO tells a miss from a hit.
+            ' overwrites the caller's state. A miss leaves OK2GO False and sets StartPoint to 0,
+            ' which callers testing StartPoint > 0 take as not found.
             While OK2GO = False And x < UBound(RIB) - 6
                 For Y = x To x + Num2Check - 1
                     ' When False, each element is passed through Asc and compared as a character;
@@ -370,7 +370,7 @@ Public Class SuperAuto
                 End If
             End While
             If x + 7 >= UBound(RIB) Then
-                StartPoint = 2
+                StartPoint = 0
             Else
                 StartPoint = x
             End If
@@ -597,6 +597,8 @@ Public Class SuperAuto
                     Else
                         GraphOversampler2 = 1
                     End If
+                    ' Get_Modem_Config and Get_Flash_Config check their CRC by this byte too.
+                    FirmMaj = GraphOversampler2
                     ' An oversampler byte of 0 skips the CRC, and the reply counts as valid. A
                     ' missing header forces the CRC check.
                     If GraphOversampler2 <> 0 Then
@@ -647,7 +649,7 @@ Public Class SuperAuto
                 OK2GO = False
             End If
         End While
-        Get_Modem_Config = OK2GO
+        Get_Modem_Config = CRCOK
     End Function
     Public Function Get_Graph_Log()   'Called from 2 times from Peripheral Settings to update modem firmware and modem config code
         CRCOK = False
@@ -672,7 +674,7 @@ Public Class SuperAuto
                     LSend(7) = Asc("0")
                     LSend(8) = Asc("0")
                     LSend(9) = Asc("0")
-                    Find_Starting_Point(LSend, 10, False)
+                    Find_Starting_Point(LSend, 10, True)
                     If StartPoint > 0 Then
                         Compare_CRC("VML")
                     End If
@@ -681,9 +683,7 @@ Public Class SuperAuto
                 CRCOK = False
             End If
         End While
-        If CRCOK Then
-            OK2GO = True
-        End If
+        OK2GO = CRCOK
         ' Returns an Object array of {success flag, RIB}, not a Boolean.
         Return New Object() {OK2GO, RIB}
     End Function
@@ -716,7 +716,7 @@ Public Class SuperAuto
                 OK2GO = False
             End If
         End While
-        Get_Flash_Config = OK2GO
+        Get_Flash_Config = CRCOK
     End Function
     Public Function Start_Stop_Graph(ByVal StartCommand As Object, ByVal StartOrStop As Object) As Boolean
         OK2GO = False
@@ -760,8 +760,8 @@ Public Class SuperAuto
                 lsgreset(8) = &H65
                 lsgreset(9) = &H73
                 Dim FindSGS(9) As Byte
-                ' The command text chooses which fixed 10-byte pattern counts as success. The
-                ' reply is not CRC-checked.
+                ' The command text chooses which fixed 10-byte pattern counts as success, its
+                ' bytes compared as they are. The reply is not CRC-checked.
                 If InStr(1, StartCommand, "GMNx0", CompareMethod.Binary) > 0 Then
                     Buffer.BlockCopy(lsgstart, 0, FindSGS, 0, 10)
                 End If
@@ -771,7 +771,7 @@ Public Class SuperAuto
                 If InStr(1, StartCommand, "RSTx0", CompareMethod.Binary) > 0 Then
                     Buffer.BlockCopy(lsgreset, 0, FindSGS, 0, 10)
                 End If
-                Find_Starting_Point(FindSGS, 10, False)
+                Find_Starting_Point(FindSGS, 10, True)
                 If RIB.GetUpperBound(0) > 0 And StartPoint > 0 Then
                     OK2GO = True
                 End If

@@ -1084,7 +1084,7 @@ Public Class SuperAutoSerial
                 CRCOK = False
             End If
         End While
-        Return OK2GO
+        Return CRCOK
     End Function
 
     ''' <summary>
@@ -1118,7 +1118,7 @@ Public Class SuperAutoSerial
                 CRCOK = False
             End If
         End While
-        Return OK2GO
+        Return CRCOK
     End Function
 
     ''' <summary>
@@ -1152,7 +1152,7 @@ Public Class SuperAutoSerial
                 CRCOK = False
             End If
         End While
-        If CRCOK Then OK2GO = True
+        OK2GO = CRCOK
         Return {OK2GO, RIB}
     End Function
 #End Region
@@ -1287,9 +1287,9 @@ Public Class SuperAutoSerial
                     PP = PP + 1
                 End If
             Loop
-            ' When nothing is found, PP is at UBound - 6 or beyond, so StartPoint becomes 2 in
-            ' that case too. Only OK2GO tells a real match apart from this value.
-            If PP + 7 >= UBound(RIB) Then StartPoint = 2 Else StartPoint = PP
+            ' When nothing is found, PP is at UBound - 6 or beyond, so StartPoint becomes 0, which
+            ' callers testing StartPoint > 0 take as not found.
+            If PP + 7 >= UBound(RIB) Then StartPoint = 0 Else StartPoint = PP
         Catch EX As Exception
             OK2GO = False
         End Try

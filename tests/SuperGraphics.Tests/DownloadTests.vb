@@ -131,6 +131,54 @@ Public Class DownloadTests
     <Theory>
     <InlineData("TCP")>
     <InlineData("serial")>
+    Public Sub AModemSettingsReplyWithABadCRCIsRefused(ByVal Line As String)
+        StartUnit(Line, "--bad-crc DMM")
+        Using f = StartForm1()
+            Dim Unit As Object, Port As New IO.Ports.SerialPort("COM" & AllGraphs(0).COMPort, AllGraphs(0).Baud)
+            If Line = "TCP" Then
+                Unit = New SuperAuto(NSx, New TcpClient)
+                Assert.True(Unit.IPCall_Graph(UnitAddress) And Unit.Unlock_Graph())
+            Else
+                Port.Open()
+                Unit = New SuperAutoSerial(0, Port)
+                Assert.True(Unit.Contact_Graph())
+            End If
+            Assert.True(Unit.Get_Graph_Configuration())
+            Assert.False(Unit.Get_Modem_Config())
+            Port.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AStartIsConfirmedByTheUnitsReplyAndAHaltReplyWithoutItsPatternIsNot()
+        StartUnit("TCP")
+        ' A unit that answers every command with a line of its own.
+        Dim Other As New TcpListener(System.Net.IPAddress.Loopback, 0)
+        Other.Start()
+        Dim Answering = Task.Run(Sub()
+                                     Using c = Other.AcceptTcpClient(), s = c.GetStream()
+                                         Dim Buffer(255) As Byte, Reply() As Byte = Text.Encoding.ASCII.GetBytes(vbCrLf & "BUSY".PadRight(30))
+                                         While s.Read(Buffer, 0, 256) > 0
+                                             s.Write(Reply, 0, Reply.Length)
+                                         End While
+                                     End Using
+                                 End Sub)
+        Using f = StartForm1()
+            Dim Unit As New SuperAuto(NSx, New TcpClient)
+            Assert.True(Unit.IPCall_Graph(UnitAddress) And Unit.Unlock_Graph())
+            Assert.True(Unit.Start_Stop_Graph("GMNx0" & vbCr, True))
+            Unit.Kill_Call()
+            Unit = New SuperAuto(NSx, New TcpClient)
+            Assert.True(Unit.IPCall_Graph("127.0.0.1:" & CType(Other.LocalEndpoint, System.Net.IPEndPoint).Port))
+            Assert.False(Unit.Start_Stop_Graph("HLTx0" & vbCr, True))
+            Unit.Kill_Call()
+        End Using
+        Other.Stop()
+    End Sub
+
+    <Theory>
+    <InlineData("TCP")>
+    <InlineData("serial")>
     Public Sub AReplyWithABadCRCIsRetriedThenRefused(ByVal Line As String)
         StartUnit(Line, "--bad-crc DCM")
         Using f = StartForm1()
