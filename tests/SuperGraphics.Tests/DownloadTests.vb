@@ -155,14 +155,14 @@ Public Class DownloadTests
         ' A unit that answers every command with a line of its own.
         Dim Other As New TcpListener(System.Net.IPAddress.Loopback, 0)
         Other.Start()
-        Dim Answering = Task.Run(Sub()
-                                     Using c = Other.AcceptTcpClient(), s = c.GetStream()
-                                         Dim Buffer(255) As Byte, Reply() As Byte = Text.Encoding.ASCII.GetBytes(vbCrLf & "BUSY".PadRight(30))
-                                         While s.Read(Buffer, 0, 256) > 0
-                                             s.Write(Reply, 0, Reply.Length)
-                                         End While
-                                     End Using
-                                 End Sub)
+        Task.Run(Sub()
+                     Using c = Other.AcceptTcpClient(), s = c.GetStream()
+                         Dim Buffer(255) As Byte, Reply() As Byte = Text.Encoding.ASCII.GetBytes(vbCrLf & "BUSY".PadRight(30))
+                         While s.Read(Buffer, 0, 256) > 0
+                             s.Write(Reply, 0, Reply.Length)
+                         End While
+                     End Using
+                 End Sub)
         Using f = StartForm1()
             Dim Unit As New SuperAuto(NSx, New TcpClient)
             Assert.True(Unit.IPCall_Graph(UnitAddress) And Unit.Unlock_Graph())

@@ -185,21 +185,23 @@ Public Class ReportTests
             If Kind = "L" Then
                 ' A row an event, read by pdftotext: number, kind, unit, file, R, T, V, air, vector
                 ' sum; each holds its own R peak and vector sum, whatever the other's kind.
-                Using x = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Saved & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                    Dim Events = x.StandardOutput.ReadToEnd().Split(ControlChars.Lf).Where(Function(l) l.Contains(" (W) ")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray
-                    Assert.Equal({"E.NS8", "F.NSZ"}, Events.Select(Function(r) r(3)).OrderBy(Function(n) n).ToArray)
-                    Assert.All(Events, Sub(r) Assert.Equal({"1.0", "1.02"}, {r(4), r(8)}))
-                End Using
+                Dim Events = PdfText(Saved).Split(ControlChars.Lf).Where(Function(l) l.Contains(" (W) ")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray
+                Assert.Equal({"E.NS8", "F.NSZ"}, Events.Select(Function(r) r(3)).OrderBy(Function(n) n).ToArray)
+                Assert.All(Events, Sub(r) Assert.Equal({"1.0", "1.02"}, {r(4), r(8)}))
             End If
             If Kind = "F" And Portrait Then
                 ' The spectra are labelled up their Y axis, from 0 at the foot.
-                Using x = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Saved & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                    Dim Fft As String = x.StandardOutput.ReadToEnd().Split({"FAST FOURIER"}, StringSplitOptions.None)(1)
-                    Assert.Matches("Radial\s+([\d.]+\s+){5}0\s", Fft)
-                End Using
+                Assert.Matches("Radial\s+([\d.]+\s+){5}0\s", PdfText(Saved).Split({"FAST FOURIER"}, StringSplitOptions.None)(1))
             End If
         End Using
     End Sub
+
+    ''' <summary>The text of a PDF file, laid out as on its pages, as pdftotext reads it.</summary>
+    Private Shared Function PdfText(ByVal file As String) As String
+        Using x = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & file & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return x.StandardOutput.ReadToEnd()
+        End Using
+    End Function
 
     ''' <summary>
     ''' Answers the next window titled as given as a user would: presses the keys given, if any,
